@@ -1,0 +1,4 @@
+Partial Class frmConv
+    Inherits DevComponents.DotNetBar.OfficeForm
+
+End Class
