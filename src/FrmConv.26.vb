@@ -119,7 +119,7 @@ Partial Public Class frmConv
 
             ' Only the first three characters of the NaiGaesan result are read as the age. Val
             ' keeps the leading number part.
-            clR.Age = Val(Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+            clR.Age = Val(Strings.Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
 
             ' The seventh character of clR.Jumin decides sex. An odd digit (1, 3, 5, 7, 9) gives
             ' 남. Any other character, or an empty or short value, gives 여.

@@ -102,7 +102,7 @@ Partial Public Class frmConv
             ' Val drops non-digits, then the value is reshaped as a date: 19800512 becomes
             ' 1980-05-12. If the result is not a valid date, the birthday is blanked.
             If Not IsDate(Format(Val(clR.Birth), "0000-00-00")) Then clR.Birth = ""
-            clR.Age = Val(Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+            clR.Age = Val(Strings.Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
 
             ' Only the 7th character of the decrypted number is checked. An odd digit gives male,
             ' and anything else, including an empty value, gives female.

@@ -141,7 +141,7 @@ Partial Public Class frmConv
 
                     ' Only the first three characters of NaiGaesan's result are read as the age;
                     ' Val gives 0 when they start with no digit.
-                    .Age = Val(Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), .Jumin), 3))
+                    .Age = Val(Strings.Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), .Jumin), 3))
 
                     ' The 7th character of Jumin decides sex: odd digits give "남", and anything
                     ' else gives "여", including an empty or short Jumin, where Mid returns "".

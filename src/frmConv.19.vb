@@ -108,7 +108,7 @@ Partial Public Class frmConv
                     End If
                     ' Val reads only leading digits, so any text after the age in the first three
                     ' characters is dropped.
-                    clR.Age = Val(Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+                    clR.Age = Val(Strings.Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
                     ' This reuses sujong for the seventh character of Jumin. An odd digit gives 남;
                     ' anything else, including a short or empty value, gives 여.
                     sujong = Mid$(clR.Jumin, 7, 1)
@@ -196,7 +196,7 @@ Partial Public Class frmConv
                             If Trim(.Item("susul_yongdo") & "") <> "" Then
                                 ' The first two characters of susul_yongdo, prefixed with "42",
                                 ' form the lookup key.
-                                CLADataConv("cb용도", ktMyungSeek("42" & Left(Trim(.Item("susul_yongdo") & ""), 2)), "")
+                                CLADataConv("cb용도", ktMyungSeek("42" & Strings.Left(Trim(.Item("susul_yongdo") & ""), 2)), "")
                             Else
                                 CLADataConv("cb용도", "", "")
                             End If

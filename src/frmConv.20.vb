@@ -124,7 +124,7 @@ Partial Public Class frmConv
             End If
 
             ' Only the first three characters of NaiGaesan's result are converted to a number.
-            clR.Age = Val(Left(NaiGaesan(DateTime.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+            clR.Age = Val(Strings.Left(NaiGaesan(DateTime.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
 
             ' The 7th character of the jumin decides sex: odd digits give 남. Anything else,
             ' including a jumin shorter than 7 characters, gives 여.

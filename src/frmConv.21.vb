@@ -103,7 +103,7 @@ Partial Public Class frmConv
                 If Not IsDate(Format(Val(clR.Birth), "0000-00-00")) Then
                     clR.Birth = Trim(dr2("wj_birthday") & "")
                 End If
-                clR.Age = Val(Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+                clR.Age = Val(Strings.Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
                 ' Odd digits in the seventh character of the decrypted Jumin give "F"; anything
                 ' else, including an empty value, gives "M".
                 Dim Sex As String = Mid(clR.Jumin, 7, 1)

@@ -106,7 +106,7 @@ Partial Public Class frmConv
                 If IsDate(Format(Val(clR.Birth), "0000-00-00")) = False Then
                     clR.Birth = ""
                 End If
-                clR.Age = Val(Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+                clR.Age = Val(Strings.Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
 
                 ' The seventh character of the decrypted number picks the sex. Any other
                 ' character, or a number too short to have one, falls to 여.

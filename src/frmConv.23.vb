@@ -112,7 +112,7 @@ Partial Public Class frmConv
             If IsDate(Format(Val(clR.Birth), "0000-00-00")) = False Then clR.Birth = ""
             ' The age is taken from today's date, not the issue date, using the first three
             ' characters of NaiGaesan's result. Non-numeric text yields 0.
-            clR.Age = CStr(Val(Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3)))
+            clR.Age = CStr(Val(Strings.Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3)))
             ' The 7th character of the resident number decides the sex. Odd digits give 남;
             ' anything else, including a short or empty number, gives 여.
             Sex = Mid(clR.Jumin, 7, 1)

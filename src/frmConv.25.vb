@@ -114,7 +114,7 @@ Partial Public Class frmConv
                     End If
 
                     ' Val reads only the leading digits of the first three characters.
-                    clR.Age = Val(Left(NaiGaesan(System.DateTime.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+                    clR.Age = Val(Strings.Left(NaiGaesan(System.DateTime.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
                     ' The seventh character decides sex. Odd digits map to 남, and anything else,
                     ' including a short or empty value, maps to 여.
                     Select Case Mid(clR.Jumin, 7, 1)

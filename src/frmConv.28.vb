@@ -3,8 +3,6 @@ Imports cspModCommon
 Partial Public Class frmConv
     Inherits DevComponents.DotNetBar.OfficeForm
 
-    Private Reconv As Boolean
-    Private Addconv As Boolean
 
     Private Function Covid19sinsokConv() As Boolean
         Dim sSql As String = ""

@@ -265,7 +265,7 @@ Partial Public Class frmConv
                 ' Age is worked out as of today, not as of the issue date.
                 dtJin = Now
 
-                clR.Age = Val(Left(NaiGaesan(dtJin.ToString("yyyyMMdd"), clR.Jumin), 3))
+                clR.Age = Val(Strings.Left(NaiGaesan(dtJin.ToString("yyyyMMdd"), clR.Jumin), 3))
 
                 ' The 7th digit of the number sets the sex. An odd digit gives 남, and any other
                 ' value, including an empty one, gives 여.

@@ -129,7 +129,7 @@ Partial Public Class frmConv
                 End If
             End If
 
-            DirYear = Left(Ymd, 4)
+            DirYear = Strings.Left(Ymd, 4)
             ' For CapDir "D:\cap", Ymd "20210315", EtcCode "01", Chart "12345", CapNo "7" and
             ' ".jpg", this gives D:\cap\2021\01\1234520210315007.jpg.
             ImageFile = Replace(modCommon.WSREC.CapDir & "\" & DirYear & "\" & EtcCode & "\" & Chart & Ymd & Format(Val(CapNo), "000") & FileExt, "/", "\").Replace("\\20", "\20")
@@ -203,7 +203,7 @@ Partial Public Class frmConv
         Dim DirYear As String
         Dim Result As Boolean
 
-        DirYear = Left(Ymd, 4)
+        DirYear = Strings.Left(Ymd, 4)
 
         ' The lookup goes to the same yearly table the row would be written to, using the first
         ' four characters of Ymd.

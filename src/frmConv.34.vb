@@ -595,7 +595,7 @@ DELETE FROM baselist WHERE bl_gubun = '청구' AND bl_code = '테스트' "
         With sprForm
             ' Right(..., 4) of ".xlsx" is "XLSX", so that case is listed without the dot. An
             ' unknown extension loads nothing, and the sheet keeps the previous form.
-            Select Case UCase(Right(FormFile, 4))
+            Select Case UCase(Strings.Right(FormFile, 4))
                 Case ".XML"
                     .Open(FormFile)
                     If Dir(FormFile) <> "" Then

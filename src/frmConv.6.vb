@@ -10,7 +10,6 @@ Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.Model
 Imports FarPoint.Win.Spread.CellType
 Imports FarPoint.Win
-Imports FarPoint.Win.VisualStyles
 Partial Public Class frmConv
     Inherits DevComponents.DotNetBar.OfficeForm
 

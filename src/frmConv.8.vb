@@ -104,7 +104,7 @@ Partial Public Class frmConv
                 ' date is left blank.
                 If IsDate(Format(Val(clR.Birth), "0000-00-00")) = False Then clR.Birth = ""
                 ' Only the first three characters of the result are used as the age.
-                clR.Age = Val(Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+                clR.Age = Val(Strings.Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
                 sTagName = Mid(clR.Jumin, 7, 1)
                 ' The 7th character of Jumin decides the sex. An odd digit gives 남. Anything else,
                 ' including a blank or short value, gives 여.

@@ -113,7 +113,7 @@ Partial Public Class frmConv
                 End If
                 ' Age is computed against today's date, so rerunning on another day can store a
                 ' different age.
-                clR.Age = Val(Left(modCommon.NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
+                clR.Age = Val(Strings.Left(modCommon.NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
                 ' The seventh character of the resident number decides sex. An odd digit gives 남;
                 ' anything else, including a short or empty value, gives 여.
                 Select Case Mid(clR.Jumin, 7, 1)
@@ -178,7 +178,7 @@ Partial Public Class frmConv
                         Call CLADataConv("ck매독검사", Trim(.Item("hilban_gumsa6") & ""), "")
                         ' hilban_gumsa3 packs a flag in its first character and text from the
                         ' third on. The second character is dropped.
-                        Call CLADataConv("ck기타", Left(Trim(.Item("hilban_gumsa3") & ""), 1), "")
+                        Call CLADataConv("ck기타", Strings.Left(Trim(.Item("hilban_gumsa3") & ""), 1), "")
                         Call CLADataConv("tx기타", Mid(Trim(.Item("hilban_gumsa3") & ""), 3), "")
                         Call CLADataConv("dt발행일", clR.Balhang, "")
                         Call CLADataConv("lb병원명칭", clR.HosName, "")

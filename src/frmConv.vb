@@ -310,11 +310,4 @@ EndLine:
 
     End Sub
 
-    ''' <summary>
-    ''' Convert.ToString turns Nothing into "", so a missing field is stored as an empty string. The
-    ''' escaped text must always be placed inside single quotes.
-    ''' </summary>
-    Private Shared Function SqlText(value As Object) As String
-        Return MySqlHelper.EscapeString(Convert.ToString(value))
-    End Function
 End Class

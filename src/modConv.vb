@@ -613,7 +613,7 @@ Module modConv
         Dim sel = New MySqlConnection
         Dim server As String
         Try
-            server = "SERVER=203.0.113.10;"
+            server = "SERVER=" & IniFile_Read(Application.StartupPath & "\eSetup.ini", "Server", "Address") & ";"
             server = server & "PORT=3108;"
             server = server & "UID=root;"
             server = server & "PWD=<db-password>;"

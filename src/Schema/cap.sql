@@ -1,0 +1,22 @@
+CREATE TABLE IF NOT EXISTS @table (
+  cap_auto INT NOT NULL AUTO_INCREMENT,
+  cap_caauto INT NOT NULL DEFAULT 0,
+  cap_chart VARCHAR(50) NOT NULL DEFAULT '',
+  cap_yuhyung VARCHAR(50) NOT NULL DEFAULT '',
+  cap_ymd VARCHAR(20) NOT NULL DEFAULT '',
+  cap_gubun VARCHAR(50) NOT NULL DEFAULT '',
+  cap_etc VARCHAR(50) NOT NULL DEFAULT '',
+  cap_no INT NOT NULL DEFAULT 0,
+  cap_path VARCHAR(500) NOT NULL DEFAULT '',
+  cap_index VARCHAR(10) NOT NULL DEFAULT '0',
+  cap_image LONGBLOB NULL DEFAULT NULL,
+  cap_dc VARCHAR(10) NOT NULL DEFAULT '0',
+  cap_indate VARCHAR(20) NOT NULL DEFAULT '',
+  cap_update VARCHAR(20) NOT NULL DEFAULT '',
+  cap_dcdate VARCHAR(20) NOT NULL DEFAULT '',
+  cap_inuser VARCHAR(50) NOT NULL DEFAULT '',
+  cap_upuser VARCHAR(50) NOT NULL DEFAULT '',
+  cap_dcuser VARCHAR(50) NOT NULL DEFAULT '',
+  PRIMARY KEY (cap_auto),
+  UNIQUE KEY (cap_chart, cap_yuhyung, cap_ymd, cap_gubun, cap_etc, cap_no)
+) DEFAULT CHARSET=utf8mb4;

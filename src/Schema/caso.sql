@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS @table (
+  caso_auto INT NOT NULL AUTO_INCREMENT,
+  PRIMARY KEY (caso_auto)
+) DEFAULT CHARSET=utf8mb4;

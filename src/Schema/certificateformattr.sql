@@ -1,0 +1,23 @@
+CREATE TABLE IF NOT EXISTS @table (
+  cfa_form VARCHAR(50) NOT NULL DEFAULT '',
+  cfa_version VARCHAR(50) NOT NULL DEFAULT '',
+  cfa_seq INT NOT NULL DEFAULT 0,
+  cfa_formname VARCHAR(100) NOT NULL DEFAULT '',
+  cfa_attrcode VARCHAR(100) NOT NULL DEFAULT '',
+  cfa_index VARCHAR(10) NOT NULL DEFAULT '',
+  cfa_attrname VARCHAR(100) NOT NULL DEFAULT '',
+  cfa_type VARCHAR(20) NOT NULL DEFAULT '',
+  cfa_encoding VARCHAR(10) NOT NULL DEFAULT '',
+  cfa_row INT NOT NULL DEFAULT 0,
+  cfa_col INT NOT NULL DEFAULT 0,
+  cfa_size INT NOT NULL DEFAULT 0,
+  cfa_maxrows INT NOT NULL DEFAULT 0,
+  cfa_caltype VARCHAR(20) NOT NULL DEFAULT '',
+  cfa_calculation TEXT NOT NULL DEFAULT '',
+  cfa_etc1 VARCHAR(255) NOT NULL DEFAULT '',
+  cfa_etc2 VARCHAR(255) NOT NULL DEFAULT '',
+  cfa_etc3 VARCHAR(255) NOT NULL DEFAULT '',
+  cfa_etc4 VARCHAR(255) NOT NULL DEFAULT '',
+  cfa_etc5 VARCHAR(255) NOT NULL DEFAULT '',
+  PRIMARY KEY (cfa_form, cfa_version, cfa_seq)
+) DEFAULT CHARSET=utf8mb4;

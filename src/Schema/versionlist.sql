@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS @table (
+  vl_version VARCHAR(20) NOT NULL DEFAULT '',
+  PRIMARY KEY (vl_version)
+) DEFAULT CHARSET=utf8mb4;
