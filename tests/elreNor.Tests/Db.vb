@@ -5,6 +5,8 @@ Imports MySql.Data.MySqlClient
 ' (127.0.0.1:3108), both started by .ci/db. Each test starts from empty databases.
 Public Module Db
     Public Const Local As String = "Server=127.0.0.1;Port=3306;Uid=elrenor;Pwd=elrenor;CharSet=utf8mb4;Allow User Variables=True"
+    Public Const Clinic As String = Local & ";Database=cs2002"
+    Public Const Emr As String = Local & ";Database=emr"
     Public Const Central As String = "Server=127.0.0.1;Port=3108;Uid=root;Pwd=<db-password>;CharSet=utf8mb4;Allow User Variables=True"
     Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
 
@@ -47,13 +49,22 @@ Public Module Db
     End Function
 
     Public Function Scalar(sql As String, ParamArray values As Object()) As String
-        Dim dt = Rows(Local, sql, values)
+        Dim dt = Rows(Clinic, sql, values)
         Return If(dt.Rows.Count = 0, Nothing, dt.Rows(0)(0).ToString())
     End Function
 
     ''' <summary>Creates table (db.name) with text columns; a column written "name TYPE" keeps its type.</summary>
     Public Sub Table(cs As String, name As String, ParamArray cols As String())
         Exec(cs, "CREATE TABLE " & name & " (" & String.Join(",", cols.Select(Function(c) If(c.Contains(" "), c, c & " VARCHAR(255) NOT NULL DEFAULT ''"))) & ")")
+    End Sub
+
+    ''' <summary>Creates clinic tables (cs2002) with the text columns that data/legacy.txt lists for each.</summary>
+    Public Sub Legacy(ParamArray names As String())
+        Dim lines = File.ReadAllLines(Path.Combine(Folder, "data", "legacy.txt"))
+        For Each name In names
+            Dim cols = lines.First(Function(l) l.StartsWith(name & ":")).Substring(name.Length + 1).Split(" "c).Where(Function(c) c <> "")
+            Table(Clinic, name, cols.Select(Function(c) c & " TEXT NOT NULL DEFAULT ''").ToArray())
+        Next
     End Sub
 
     ''' <summary>Inserts one row: pairs are column, value, column, value, ...</summary>
