@@ -19,3 +19,62 @@ Public Class StartTests
         End Try
     End Sub
 End Class
+
+' The first start: eSetup.ini without BasePath asks for the base folder, and the answer stays for the next start.
+Public Class BasePathTests
+    <Fact>
+    Public Sub BlankBasePathAsksAndKeepsTheAnswer()
+        Db.Reset()
+        Dim ini = IO.Path.Combine(Db.Folder, "eSetup.ini")
+        IO.File.WriteAllText(ini, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(ini), "BasePath=.*", "BasePath="))
+        Dim asked = 0
+        Dim frm As frmConv = Nothing
+        Ui.Run(Sub()
+                   frm = New frmConv()
+                   frm.Show()
+               End Sub, dialog:=Sub(dlg)
+                                    asked += 1
+                                    dlg.AcceptButton.PerformClick()
+                                End Sub)
+        Ui.Dispose(frm)
+        Assert.Equal(1, asked)
+        Assert.Matches("BasePath=.+", IO.File.ReadAllText(ini))
+        Ui.Run(Sub()
+                   frm = New frmConv()
+                   frm.Show()
+               End Sub, dialog:=Sub(dlg) asked += 1)
+        Ui.Dispose(frm)
+        Assert.Equal(1, asked)
+    End Sub
+End Class
+
+' The 제증명 tab's own check-box rules: 전 체 greys the types, 기간 체크 opens the dates, 재변환 and 추가변환 exclude each other.
+Public Class TabRulesTests
+    <Fact>
+    Public Sub BoxesFollowTheirRules()
+        Db.Reset()
+        Dim frm = Ui.Open()
+        Try
+            Ui.Run(Sub()
+                       Dim box = Function(n As String) Ui.Find(Of CheckBox)(frm, n)
+                       Assert.False(box("chkIlban").Enabled)
+                       box("chkAll").Checked = False
+                       Assert.True(box("chkIlban").Enabled And box("chkyyRequest").Enabled And box("chkCovidPCR").Enabled)
+                       box("chkAll").Checked = True
+                       Assert.False(box("chkSo").Enabled Or box("chkyyRequest").Enabled)
+
+                       Assert.False(Ui.Find(Of Control)(frm, "grpTerm").Enabled)
+                       box("chkTerm").Checked = True
+                       Assert.True(Ui.Find(Of Control)(frm, "grpTerm").Enabled)
+
+                       box("chkReConv").Checked = True
+                       box("chkAddConv").Checked = True
+                       Assert.False(box("chkReConv").Checked)
+                       box("chkReConv").Checked = True
+                       Assert.False(box("chkAddConv").Checked)
+                   End Sub)
+        Finally
+            Ui.Dispose(frm)
+        End Try
+    End Sub
+End Class

@@ -23,8 +23,9 @@ Public Module Ui
         ready.WaitOne()
     End Sub
 
-    ''' <summary>Runs action on the UI thread; each message box shown meanwhile is answered with answer. Returns the boxes' texts.</summary>
-    Public Function Run(action As Action, Optional answer As DialogResult = DialogResult.Yes) As List(Of String)
+    ''' <summary>Runs action on the UI thread; each message box shown meanwhile is answered with answer, and each other
+    ''' dialog is handed to dialog (on the UI thread). Returns the boxes' texts.</summary>
+    Public Function Run(action As Action, Optional answer As DialogResult = DialogResult.Yes, Optional dialog As Action(Of Form) = Nothing) As List(Of String)
         EnsureThread()
         Dim texts As New List(Of String)
         Dim failure As Exception = Nothing
@@ -43,6 +44,8 @@ Public Module Ui
                 If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso answered.Add(f) Then
                     texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                     f.BeginInvoke(New Action(Sub() f.DialogResult = answer))
+                ElseIf dialog IsNot Nothing AndAlso f.Modal AndAlso f.Visible AndAlso answered.Add(f) Then
+                    f.BeginInvoke(New Action(Sub() dialog(f)))
                 End If
             Next
             Thread.Sleep(50)
