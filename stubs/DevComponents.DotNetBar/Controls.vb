@@ -156,6 +156,16 @@ Namespace DevComponents.DotNetBar.Controls
         Inherits RichTextBox
 
         Public ReadOnly Property BackgroundStyle As New ElementStyle()
+
+        ' Plain text is written in the system's code page, as Windows does; Mono's own
+        ' RichTextBox writes it as ASCII, which turns Korean text into "?".
+        Public Overloads Sub SaveFile(path As String, fileType As RichTextBoxStreamType)
+            If fileType = RichTextBoxStreamType.PlainText Then
+                System.IO.File.WriteAllText(path, Text, System.Text.Encoding.Default)
+            Else
+                MyBase.SaveFile(path, fileType)
+            End If
+        End Sub
     End Class
 
     ' A text box that shows WatermarkText in grey while it is empty, and swallows the Enter key
