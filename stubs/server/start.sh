@@ -57,32 +57,6 @@ CREATE DATABASE IF NOT EXISTS certification DEFAULT CHARACTER SET utf8mb4;
 CREATE DATABASE IF NOT EXISTS cpm DEFAULT CHARACTER SET utf8mb4;
 CREATE DATABASE IF NOT EXISTS test DEFAULT CHARACTER SET utf8mb4;
 
-CREATE TABLE IF NOT EXISTS certification.certificateattr (
-  ca_attrcode VARCHAR(100) NOT NULL DEFAULT '',
-  ca_attrname VARCHAR(100) NOT NULL DEFAULT '',
-  ca_type VARCHAR(20) NOT NULL DEFAULT '',
-  ca_encoding VARCHAR(10) NOT NULL DEFAULT '',
-  ca_base VARCHAR(255) NOT NULL DEFAULT '',
-  ca_length INT NOT NULL DEFAULT 0,
-  ca_basetext TEXT NOT NULL DEFAULT '',
-  ca_button VARCHAR(10) NOT NULL DEFAULT '',
-  ca_multiline VARCHAR(10) NOT NULL DEFAULT '',
-  ca_negdigit INT NOT NULL DEFAULT 0,
-  ca_textinput VARCHAR(10) NOT NULL DEFAULT '',
-  ca_width INT NOT NULL DEFAULT 0,
-  ca_height INT NOT NULL DEFAULT 0,
-  ca_etc1 VARCHAR(255) NOT NULL DEFAULT '',
-  ca_etc2 VARCHAR(255) NOT NULL DEFAULT '',
-  PRIMARY KEY (ca_attrcode)
-) DEFAULT CHARSET=utf8mb4;
-
-CREATE TABLE IF NOT EXISTS certification.certificateattrsitem (
-  cai_attrcode VARCHAR(100) NOT NULL DEFAULT '',
-  cai_seq INT NOT NULL DEFAULT 0,
-  cai_item TEXT NOT NULL DEFAULT '',
-  PRIMARY KEY (cai_attrcode, cai_seq)
-) DEFAULT CHARSET=utf8mb4;
-
 CREATE TABLE IF NOT EXISTS certification.certificateform (
   cf_form VARCHAR(50) NOT NULL DEFAULT '',
   cf_version VARCHAR(50) NOT NULL DEFAULT '',
@@ -92,52 +66,12 @@ CREATE TABLE IF NOT EXISTS certification.certificateform (
   cf_file LONGBLOB NULL DEFAULT NULL,
   PRIMARY KEY (cf_form, cf_version)
 ) DEFAULT CHARSET=utf8mb4;
-
-CREATE TABLE IF NOT EXISTS certification.certificateformattr (
-  cfa_form VARCHAR(50) NOT NULL DEFAULT '',
-  cfa_version VARCHAR(50) NOT NULL DEFAULT '',
-  cfa_seq INT NOT NULL DEFAULT 0,
-  cfa_formname VARCHAR(100) NOT NULL DEFAULT '',
-  cfa_attrcode VARCHAR(100) NOT NULL DEFAULT '',
-  cfa_index VARCHAR(10) NOT NULL DEFAULT '',
-  cfa_attrname VARCHAR(100) NOT NULL DEFAULT '',
-  cfa_type VARCHAR(20) NOT NULL DEFAULT '',
-  cfa_encoding VARCHAR(10) NOT NULL DEFAULT '',
-  cfa_row INT NOT NULL DEFAULT 0,
-  cfa_col INT NOT NULL DEFAULT 0,
-  cfa_size INT NOT NULL DEFAULT 0,
-  cfa_maxrows INT NOT NULL DEFAULT 0,
-  cfa_caltype VARCHAR(20) NOT NULL DEFAULT '',
-  cfa_calculation TEXT NOT NULL DEFAULT '',
-  PRIMARY KEY (cfa_form, cfa_version, cfa_seq)
-) DEFAULT CHARSET=utf8mb4;
-
-CREATE TABLE IF NOT EXISTS cpm.versionlist (
-  vl_version VARCHAR(20) NOT NULL DEFAULT '',
-  PRIMARY KEY (vl_version)
-) DEFAULT CHARSET=utf8mb4;
-
-CREATE TABLE IF NOT EXISTS test.pronew (
-  pro_index VARCHAR(50) NOT NULL DEFAULT '',
-  pro_code VARCHAR(50) NOT NULL DEFAULT '',
-  pro_group VARCHAR(100) NOT NULL DEFAULT '',
-  pro_subgroup VARCHAR(100) NOT NULL DEFAULT '',
-  pro_myung VARCHAR(100) NOT NULL DEFAULT '',
-  pro_seq INT NOT NULL DEFAULT 0,
-  pro_groupseq INT NOT NULL DEFAULT 0,
-  pro_subgroupseq INT NOT NULL DEFAULT 0,
-  pro_remark VARCHAR(255) NOT NULL DEFAULT '',
-  pro_hanbang VARCHAR(10) NOT NULL DEFAULT '',
-  pro_kind VARCHAR(10) NOT NULL DEFAULT '',
-  pro_dismenu VARCHAR(10) NOT NULL DEFAULT '',
-  pro_dislogin VARCHAR(10) NOT NULL DEFAULT '',
-  pro_etc1 VARCHAR(255) NOT NULL DEFAULT '',
-  pro_etc2 VARCHAR(255) NOT NULL DEFAULT '',
-  pro_etc3 VARCHAR(255) NOT NULL DEFAULT '',
-  pro_etc4 VARCHAR(255) NOT NULL DEFAULT '',
-  pro_etc5 VARCHAR(255) NOT NULL DEFAULT '',
-  PRIMARY KEY (pro_code)
-) DEFAULT CHARSET=utf8mb4;
 SQL
+
+# The other server tables have the layout of the program's own copies (src/Schema).
+SCHEMA="$(dirname "$0")/../../src/Schema"
+for t in certification.certificateattr certification.certificateattrsitem certification.certificateformattr cpm.versionlist test.pronew; do
+    sed "s/@table/$t/" "$SCHEMA/${t#*.}.sql"
+done | mariadb --no-defaults -S "$SOCK" -uroot
 
 wait_ready
