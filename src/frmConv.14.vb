@@ -1427,10 +1427,10 @@ Partial Public Class frmConv
                                 pJgSogoen.T2_나_3_CDR = strArray(58)
                                 If pJgSogoen.T2_나_3_CDR <> "" Then
                                     CLADataConv("tx_3_na3_4", Trim(pJgSogoen.T2_나_3_CDR & ""))
-                                    CLADataConv("ck_3_na3_3", "1")
+                                    CLADataConv("ck_3_na3_4", "1")
                                 Else
                                     CLADataConv("tx_3_na3_4", "")
-                                    CLADataConv("ck_3_na3_3", "0")
+                                    CLADataConv("ck_3_na3_4", "0")
                                 End If
                                 ' 13 as the highest index gives the 14 boxes ck_3_na4_1 to
                                 ' ck_3_na4_14.

@@ -74,6 +74,7 @@ Partial Public Class frmConv
 
                 With Dt1.Rows(0)
                     clR.Yuhyung = Trim(.Item("cc_yuhyung") & "")
+                    clR.Jumin = DecryptValue(Trim(.Item("jumin") & ""), WSREC.Setup237)
                     clR.Birth = Trim(.Item("wj_birthday") & "")
                     If Not IsDate(Format(Val(clR.Birth), "0000-00-00")) Then
                         clR.Birth = ""
@@ -210,6 +211,7 @@ Partial Public Class frmConv
 
                 With Dt1.Rows(0)
                     clR.Yuhyung = Trim(.Item("cc_yuhyung") & "")
+                    clR.Jumin = DecryptValue(Trim(.Item("jumin") & ""), WSREC.Setup237)
                     clR.Birth = Trim(.Item("wj_birthday") & "")
                     If Not IsDate(Format(Val(clR.Birth), "0000-00-00")) Then
                         clR.Birth = ""

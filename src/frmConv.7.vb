@@ -179,7 +179,7 @@ Partial Public Class frmConv
                 ' The department key is "16" followed by the code, so code "01" looks up "1601".
                 clR.KwamokName = ktMyungSeek("16" & clR.Kwamok)
 
-                Call DocInfoSeek(clR.Meonheo2, clR.Saup, clR.Balhang, clR.DoctorName2, clR.Kwamok2, clR.License2, clR.Jongbl)
+                Call DocInfoSeek(clR.Meonheo2, clR.Balhang, clR.Saup, clR.DoctorName2, clR.Kwamok2, clR.License2, clR.Jongbl)
                 clR.KwamokName2 = ktMyungSeek("16" & clR.Kwamok2)
 
                 '## 기존 자료를 찾음 ###################################################################################################################
