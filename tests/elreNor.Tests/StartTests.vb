@@ -78,3 +78,20 @@ Public Class TabRulesTests
         End Try
     End Sub
 End Class
+
+' An error the program meets is written to its Log\yyyyMM folder, and the run goes on to its end.
+Public Class LogTests
+    <Fact>
+    Public Sub ErrorIsLoggedUnderTheMonth()
+        Db.Reset()
+        Dim folder = IO.Path.Combine(Db.Folder, "Log", Date.Now.ToString("yyyyMM"))
+        If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+        Dim frm = Ui.Open()
+        Try
+            Assert.Equal({"변환이 모두 완료되었습니다."}, Ui.Convert(frm, 1))
+        Finally
+            Ui.Dispose(frm)
+        End Try
+        Assert.Contains("jindanlist", String.Concat(IO.Directory.GetFiles(folder).Select(AddressOf IO.File.ReadAllText)))
+    End Sub
+End Class
