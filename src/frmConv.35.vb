@@ -31,11 +31,11 @@ Partial Public Class frmConv
             sql &= " WHERE jl_gubun = '14' "
             sql &= " AND jl_dc <> '1' "
             If chkTerm.CheckState = CheckState.Checked Then
-                sql &= " AND jl_ymd between '" & MySqlHelper.EscapeString(symd) & "' AND '" & MySqlHelper.EscapeString(eymd) & "' "
+                sql &= " AND jl_ymd between @p0 AND @p1 "
             End If
             sql &= " ORDER BY jl_num DESC "
 
-            dt = My_SELECT(myCon, sql, WSREC.DBDir)
+            dt = ClinicRows(sql, symd, eymd)
         Catch ex As Exception
             ErrLog("csp제증명Conv", "Frm제증명Conv.EyeConv()", sql, True)
         End Try
@@ -75,8 +75,8 @@ Partial Public Class frmConv
                 sql2 = " SELECT *, " & Decryptsql("so_sujumin", "Jumin") & " FROM sogoen"
                 sql2 &= " INNER JOIN wj ON so_chartnum = wj_chart "
                 sql2 &= " WHERE so_gubun = '14' "
-                sql2 &= " AND so_num = '" & MySqlHelper.EscapeString(clR.Num) & "' "
-                dt2 = My_SELECT(myCon, sql2, WSREC.DBDir)
+                sql2 &= " AND so_num = @p0 "
+                dt2 = ClinicRows(sql2, clR.Num)
             Catch ex As Exception
                 ErrLog("csp제증명Conv", "Frm제증명Conv.EyeConv()", sql2, True)
                 Continue For
@@ -188,6 +188,22 @@ Partial Public Class frmConv
         dt = Nothing
         dt2 = Nothing
         Return True
+    End Function
+
+    ''' <summary>
+    ''' The rows of a query on the clinic database (WSREC.DBDir), with values(i) bound to @p{i}.
+    ''' </summary>
+    Private Function ClinicRows(sql As String, ParamArray values As Object()) As DataTable
+        If myCon.Database <> WSREC.DBDir Then myCon.ChangeDatabase(WSREC.DBDir)
+        Dim cmd As New MySqlCommand(sql, myCon)
+        For i = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Dim dt As New DataTable
+        Using da As New MySqlDataAdapter(cmd)
+            da.Fill(dt)
+        End Using
+        Return dt
     End Function
 
 End Class

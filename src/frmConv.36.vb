@@ -31,10 +31,10 @@ Partial Public Class frmConv
             SQL &= " AND jl_dc <> '1' "
             ' Dashes are stripped so both bounds compare as yyyyMMdd strings. BETWEEN includes
             ' both end dates.
-            If chkTerm.CheckState = CheckState.Checked Then SQL &= " AND jl_ymd between '" & MySqlHelper.EscapeString(Symd) & "' AND '" & MySqlHelper.EscapeString(Eymd) & "' "
+            If chkTerm.CheckState = CheckState.Checked Then SQL &= " AND jl_ymd between @p0 AND @p1 "
             SQL &= " ORDER BY jl_num DESC "
 
-            dt = My_SELECT(myCon, SQL, WSREC.DBDir)
+            dt = ClinicRows(SQL, Symd, Eymd)
         Catch ex As Exception
             ErrLog("csp제증명Conv", "Frm제증명Conv.IbWhakinConv()", SQL, True)
         End Try
@@ -74,8 +74,8 @@ Partial Public Class frmConv
                 SQL2 = " SELECT *, " & Decryptsql("jnwhakin_sujumin", "Jumin") & "  FROM jnwhakin"
                 SQL2 &= " INNER JOIN wj ON jnwhakin_chartnum = wj_chart "
                 SQL2 &= " WHERE jnwhakin_gubun1 = '2' "
-                SQL2 &= " AND jnwhakin_num = '" & MySqlHelper.EscapeString(clR.Num) & "' "
-                dt2 = My_SELECT(myCon, SQL2, WSREC.DBDir)
+                SQL2 &= " AND jnwhakin_num = @p0 "
+                dt2 = ClinicRows(SQL2, clR.Num)
             Catch ex As Exception
                 ErrLog("csp제증명Conv", "Frm제증명Conv.IbWhakinConv()", SQL2, True)
                 Continue For

@@ -37,11 +37,11 @@ Partial Public Class frmConv
             strSql += " WHERE jl_gubun = '16' "
             strSql += " AND jl_dc <> '1' "
             If chkTerm.CheckState = CheckState.Checked Then
-                strSql += " AND jl_ymd between '" & MySqlHelper.EscapeString(symd) & "' AND '" & MySqlHelper.EscapeString(eymd) & "' "
+                strSql += " AND jl_ymd between @p0 AND @p1 "
             End If
             strSql += " ORDER BY jl_num DESC "
 
-            RdsRec = My_SELECT(myCon, strSql, WSREC.DBDir)
+            RdsRec = ClinicRows(strSql, symd, eymd)
         Catch ex As Exception
             ErrLog("csp제증명Conv", "Frm제증명Conv.RecruitConv()", strSql, True)
         End Try
@@ -84,9 +84,9 @@ Partial Public Class frmConv
             Try
                 latSql = " SELECT *, " & Decryptsql("ad_jumin", "Jumin") & "  FROM adopt"
                 latSql += " INNER JOIN wj ON ad_chart = wj_chart "
-                latSql += " WHERE ad_yearnum = '" & MySqlHelper.EscapeString(clR.Num) & "' "
+                latSql += " WHERE ad_yearnum = @p0 "
 
-                latRec = My_SELECT(myCon, latSql, WSREC.DBDir)
+                latRec = ClinicRows(latSql, clR.Num)
             Catch ex As Exception
                 ErrLog("csp제증명Conv", "Frm제증명Conv.RecruitConv()", latSql, True)
                 Continue For

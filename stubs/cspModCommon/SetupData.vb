@@ -11,15 +11,14 @@ Namespace cspModCommon
         ''' database, adding the row when there is none. A failure (e.g. no setup table) is logged.
         ''' </summary>
         Public Shared Sub Update(kwamok As String, no As String, value As String)
-            Dim where As String = " WHERE su_kwamok = '" & SqlString(kwamok) & "' AND su_no = '" & SqlString(no) & "'"
-            Dim sql As String = "UPDATE setup SET su_value = '" & SqlString(value) & "'" & where
+            Dim sql As String = "SELECT COUNT(*) FROM setup WHERE su_kwamok = @p0 AND su_no = @p1"
             Try
-                ' MySql.Data counts the rows matched, so a row that already holds value counts too.
-                If My_EXECUTE(myCon, sql, WSREC.DBDir) = 0 Then
-                    sql = "INSERT INTO setup (su_kwamok, su_no, su_value) VALUES ('" & SqlString(kwamok) & "', '" &
-                          SqlString(no) & "', '" & SqlString(value) & "')"
-                    My_EXECUTE(myCon, sql, WSREC.DBDir)
+                If CLng(Rows(myCon, sql, WSREC.DBDir, kwamok, no).Rows(0)(0)) > 0 Then
+                    sql = "UPDATE setup SET su_value = @p2 WHERE su_kwamok = @p0 AND su_no = @p1"
+                Else
+                    sql = "INSERT INTO setup (su_kwamok, su_no, su_value) VALUES (@p0, @p1, @p2)"
                 End If
+                Rows(myCon, sql, WSREC.DBDir, kwamok, no, value)
             Catch ex As Exception
                 ErrLog2("SetupData.Update: " & ex.Message & vbCrLf & sql, True)
             End Try

@@ -104,10 +104,9 @@ Namespace cspModCommon
         ''' when there is no such row (or no setup table, which is logged).
         ''' </summary>
         Public Function ServerSetupRead(kwamok As String, no As String) As String
-            Dim sql As String = "SELECT su_value FROM setup WHERE su_kwamok = '" & SqlString(kwamok) &
-                                "' AND su_no = '" & SqlString(no) & "'"
+            Dim sql As String = "SELECT su_value FROM setup WHERE su_kwamok = @p0 AND su_no = @p1"
             Try
-                Dim dt As DataTable = My_SELECT(myCon, sql, WSREC.DBDir)
+                Dim dt As DataTable = Rows(myCon, sql, WSREC.DBDir, kwamok, no)
                 If dt.Rows.Count = 0 Then Return Nothing
                 Return Trim(dt.Rows(0)("su_value") & "")
             Catch ex As Exception
@@ -140,9 +139,9 @@ Namespace cspModCommon
         ''' the table is missing, which is logged).
         ''' </summary>
         Public Function ktMyungSeek(code As String) As String
-            Dim sql As String = "SELECT cm_myung FROM codemyung WHERE cm_code = '" & SqlString(code & "") & "'"
+            Dim sql As String = "SELECT cm_myung FROM codemyung WHERE cm_code = @p0"
             Try
-                Dim dt As DataTable = My_SELECT(myCon, sql, WSREC.DBDir)
+                Dim dt As DataTable = Rows(myCon, sql, WSREC.DBDir, code & "")
                 If dt.Rows.Count = 0 Then Return ""
                 Return Trim(dt.Rows(0)("cm_myung") & "")
             Catch ex As Exception
@@ -180,6 +179,20 @@ Namespace cspModCommon
             Using cmd As New MySqlCommand(sql, con)
                 Return cmd.ExecuteNonQuery()
             End Using
+        End Function
+
+        ''' <summary>As My_SELECT, with values(i) bound to @p{i}.</summary>
+        Friend Function Rows(con As MySqlConnection, sql As String, db As String, ParamArray values As Object()) As DataTable
+            UseDatabase(con, db)
+            Dim cmd As New MySqlCommand(sql, con)
+            For i As Integer = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Dim dt As New DataTable
+            Using da As New MySqlDataAdapter(cmd)
+                da.Fill(dt)
+            End Using
+            Return dt
         End Function
 
         ''' <summary>Runs a query on con in database db and returns the open reader over its rows.</summary>
@@ -229,9 +242,8 @@ Namespace cspModCommon
         ''' are not used: the tables of a MariaDB database are not kept in folders of their own.
         ''' </summary>
         Public Function TableExist(con As MySqlConnection, dataDir As String, db As String, table As String, flag As Boolean) As Boolean
-            Dim sql As String = "SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = '" &
-                                SqlString(db) & "' AND TABLE_NAME = '" & SqlString(table) & "'"
-            Return CLng(My_SELECT(con, sql, db).Rows(0)(0)) > 0
+            Dim sql As String = "SELECT COUNT(*) FROM information_schema.TABLES WHERE TABLE_SCHEMA = @p0 AND TABLE_NAME = @p1"
+            Return CLng(Rows(con, sql, db, db, table).Rows(0)(0)) > 0
         End Function
 
         ''' <summary>True when table exists in database db of the local clinic server.</summary>
@@ -265,10 +277,9 @@ Namespace cspModCommon
             My_EXECUTE(con, ddl.Replace("@table", QName(db, scratch)), db)
             Try
                 Dim sql As String = "SELECT COLUMN_NAME, COLUMN_TYPE, IS_NULLABLE, COLUMN_DEFAULT, TABLE_NAME " &
-                                    "FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = '" & SqlString(db) &
-                                    "' AND TABLE_NAME IN ('" & SqlString(table) & "', '" & SqlString(scratch) & "') " &
+                                    "FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = @p0 AND TABLE_NAME IN (@p1, @p2) " &
                                     "ORDER BY ORDINAL_POSITION"
-                Dim cols As DataTable = My_SELECT(con, sql, db)
+                Dim cols As DataTable = Rows(con, sql, db, db, table, scratch)
                 Dim have As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
                 For Each c As DataRow In cols.Rows
                     If CStr(c("TABLE_NAME")) = table Then have.Add(CStr(c("COLUMN_NAME")))
@@ -304,11 +315,10 @@ Namespace cspModCommon
         ''' updated row keeps its number.
         ''' </summary>
         Public Function DuplicateStringSeek(con As MySqlConnection, db As String, table As String) As String
-            Dim sql As String = "SELECT COLUMN_NAME FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = '" & SqlString(db) &
-                                "' AND TABLE_NAME = '" & SqlString(table) & "' AND EXTRA NOT LIKE '%auto_increment%' " &
-                                "ORDER BY ORDINAL_POSITION"
+            Dim sql As String = "SELECT COLUMN_NAME FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = @p0 AND TABLE_NAME = @p1 " &
+                                "AND EXTRA NOT LIKE '%auto_increment%' ORDER BY ORDINAL_POSITION"
             Dim parts As New List(Of String)
-            For Each row As DataRow In My_SELECT(con, sql, db).Rows
+            For Each row As DataRow In Rows(con, sql, db, db, table).Rows
                 Dim column As String = CStr(row("COLUMN_NAME"))
                 parts.Add("`" & column & "` = VALUES(`" & column & "`)")
             Next

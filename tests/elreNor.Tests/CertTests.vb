@@ -29,7 +29,7 @@ Public Class CertTests
         Next
         Db.Insert(Db.Clinic, detail(0), pairs.ToArray())
         For Each t In {"wj.wj_jumin", detail(0) & "." & detail(3)}
-            Db.Exec(Db.Clinic, $"UPDATE {t.Split("."c)(0)} SET {t.Split("."c)(1)} = HEX(AES_ENCRYPT({t.Split("."c)(1)}, '{Key}'))")
+            Db.Exec(Db.Clinic, $"UPDATE {t.Split("."c)(0)} SET {t.Split("."c)(1)} = HEX(AES_ENCRYPT({t.Split("."c)(1)}, ?p0))", Key)
         Next
     End Sub
 
@@ -88,7 +88,7 @@ Public Class CertTests
     Public Sub TypeConverts(box As String, gubun As String, form As String, version As String, detail As String, Optional hosName As String = "테스트 의원")
         Prepare(gubun, form, version, detail.Split(" "c))
         Assert.Equal(Done, Run(box))
-        Dim cl = Db.Rows(Db.Clinic, $"SELECT cl_auto, cl_form, cl_version, cl_num, cl_chart, cl_suname, CAST(AES_DECRYPT(UNHEX(cl_jumin), '{Key}') AS CHAR) AS jumin, cl_hosname, cl_doctorname FROM certificatelist")
+        Dim cl = Db.Rows(Db.Clinic, $"SELECT cl_auto, cl_form, cl_version, cl_num, cl_chart, cl_suname, CAST(AES_DECRYPT(UNHEX(cl_jumin), ?p0) AS CHAR) AS jumin, cl_hosname, cl_doctorname FROM certificatelist", Key)
         Assert.Equal(1, cl.Rows.Count)
         Assert.Equal({form, version, Num, Chart, "홍길동", Jumin, hosName, "김의사"},
                      {"cl_form", "cl_version", "cl_num", "cl_chart", "cl_suname", "jumin", "cl_hosname", "cl_doctorname"}.Select(Function(c) cl.Rows(0)(c).ToString()))

@@ -8,7 +8,7 @@ Public Class CertTests2
 
     ''' <summary>The one entry Prepare made is converted: its header, its two fields, and its ledger row in cerlist under form.</summary>
     Private Shared Sub AssertConverted(form As String, version As String, Optional hosname As String = "테스트 의원")
-        Dim cl = Db.Rows(Db.Clinic, $"SELECT cl_auto, cl_form, cl_version, cl_num, cl_chart, cl_suname, CAST(AES_DECRYPT(UNHEX(cl_jumin), '{CertTests.Key}') AS CHAR) AS jumin, cl_hosname, cl_doctorname FROM certificatelist")
+        Dim cl = Db.Rows(Db.Clinic, $"SELECT cl_auto, cl_form, cl_version, cl_num, cl_chart, cl_suname, CAST(AES_DECRYPT(UNHEX(cl_jumin), ?p0) AS CHAR) AS jumin, cl_hosname, cl_doctorname FROM certificatelist", CertTests.Key)
         Assert.Equal(1, cl.Rows.Count)
         Assert.Equal({form, version, CertTests.Num, CertTests.Chart, "홍길동", CertTests.Jumin, hosname, "김의사"},
                      {"cl_form", "cl_version", "cl_num", "cl_chart", "cl_suname", "jumin", "cl_hosname", "cl_doctorname"}.Select(Function(c) cl.Rows(0)(c).ToString()))
@@ -224,10 +224,8 @@ Public Class CertTests2
         CertTests.Prepare("31", "0928", "20220809", {"covidcertificate", "cc_chart", "cc_num", "cc_testsample", "cc_type=31"})
         Db.Legacy("ilban")
         Db.Insert(Db.Clinic, "jinlist", "jl_gubun", "01", "jl_dc", "0", "jl_ymd", "20240105", "jl_num", "2024000009", "jl_chart", "00000999")
-        Db.Insert(Db.Clinic, "wj", "wj_chart", "00000999", "wj_jumin", "9001012234567")
-        Db.Insert(Db.Clinic, "ilban", "ilban_chartnum", "00000999", "ilban_num", "2024000009", "ilban_sujumin", "9001012234567")
-        Db.Exec(Db.Clinic, $"UPDATE wj SET wj_jumin = HEX(AES_ENCRYPT(wj_jumin, '{CertTests.Key}')) WHERE wj_chart = '00000999'")
-        Db.Exec(Db.Clinic, $"UPDATE ilban SET ilban_sujumin = HEX(AES_ENCRYPT(ilban_sujumin, '{CertTests.Key}'))")
+        Db.Exec(Db.Clinic, "INSERT INTO wj (wj_chart, wj_jumin) VALUES ('00000999', HEX(AES_ENCRYPT(?p0, ?p1)))", "9001012234567", CertTests.Key)
+        Db.Exec(Db.Clinic, "INSERT INTO ilban (ilban_chartnum, ilban_num, ilban_sujumin) VALUES ('00000999', '2024000009', HEX(AES_ENCRYPT(?p0, ?p1)))", "9001012234567", CertTests.Key)
         Dim frm = Ui.Open()
         Try
             Ui.Convert(frm, 1)
@@ -235,6 +233,6 @@ Public Class CertTests2
             Ui.Dispose(frm)
         End Try
         Assert.Equal({"0101=9001012234567", "0928=" & CertTests.Jumin},
-                     Db.Rows(Db.Clinic, $"SELECT CONCAT(cl_form, '=', CAST(AES_DECRYPT(UNHEX(cl_jumin), '{CertTests.Key}') AS CHAR)) FROM certificatelist ORDER BY cl_form").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
+                     Db.Rows(Db.Clinic, "SELECT CONCAT(cl_form, '=', CAST(AES_DECRYPT(UNHEX(cl_jumin), ?p0) AS CHAR)) FROM certificatelist ORDER BY cl_form", CertTests.Key).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
     End Sub
 End Class

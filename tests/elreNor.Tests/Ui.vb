@@ -40,7 +40,13 @@ Public Module Ui
         Dim deadline = Date.Now.AddMinutes(5)
         While Not done.IsCompleted
             If Date.Now > deadline Then Throw New TimeoutException("UI action did not finish")
-            For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            Dim forms As List(Of Form)
+            Try
+                forms = Application.OpenForms.Cast(Of Form)().ToList()
+            Catch ex As Exception ' the UI thread changed the list meanwhile: look again
+                Continue While
+            End Try
+            For Each f In forms
                 If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible AndAlso answered.Add(f) Then
                     texts.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                     f.BeginInvoke(New Action(Sub() f.DialogResult = answer))
