@@ -3,18 +3,13 @@ Imports System.IO
 ' The 기본 tab: each job ticked alone (the boxes the designer ticks are unticked first), run by 변환 on rows
 ' made for it, then the rules the jobs rest on.
 Public Class BasicTests
-    Private Shared ReadOnly Ticked As String() = {"chkTblConv", "chkBaseList", "chkCashYong", "chkSelfChart", "chkLtcConv", "chkConvJegoSetup"}
     Private Const Done As String = "변환이 모두 완료되었습니다."
 
     ''' <summary>Opens the program with no box ticked on the 기본 tab, runs body on it and disposes it.</summary>
     Private Shared Sub WithForm(body As Action(Of frmConv))
         Dim frm = Ui.Open()
         Try
-            Ui.Run(Sub()
-                       For Each b In Ticked
-                           Ui.Find(Of CheckBox)(frm, b).Checked = False
-                       Next
-                   End Sub)
+            Ui.Untick(frm)
             body(frm)
         Finally
             Ui.Dispose(frm)

@@ -23,15 +23,7 @@ Public Module Db
 
     ''' <summary>Runs sql with the values bound to ?p0, ?p1, ...</summary>
     Public Sub Exec(cs As String, sql As String, ParamArray values As Object())
-        Using con As New MySqlConnection(cs)
-            con.Open()
-            Using cmd As New MySqlCommand(sql, con)
-                For i = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("?p" & i, values(i))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Rows(cs, sql, values)
     End Sub
 
     Public Function Rows(cs As String, sql As String, ParamArray values As Object()) As DataTable

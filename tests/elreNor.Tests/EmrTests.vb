@@ -13,8 +13,6 @@ Public Class EmrTests
     Private Const Code As String = "0000000403"
     ' A field as the form designer stores it: 1-based position, HTML type, a value.
     Private Const FieldXml As String = "<F{0}><tx이름 Type=""HTMLINPUTELEMENT"" Value=""홍길동"" InputType=""TEXT"" Row=""3"" Col=""2"" Size=""10"" /></F{0}>"
-    ' Ticked by the designer; unticked so that the job under test runs alone.
-    Private Shared ReadOnly Defaults As String() = {"chkTblConv", "chkBaseList", "chkCashYong", "chkSelfChart", "chkLtcConv", "chkConvJegoSetup"}
 
     ''' <summary>Opens the program, ticks only boxes on the 기본 tab, presses 변환; returns the messages.</summary>
     Private Shared Function Run(ParamArray boxes As String()) As List(Of String)
@@ -27,11 +25,7 @@ Public Class EmrTests
     End Function
 
     Private Shared Function Convert(frm As frmConv, ParamArray boxes As String()) As List(Of String)
-        Ui.Run(Sub()
-                   For Each b In Defaults
-                       Ui.Find(Of CheckBox)(frm, b).Checked = False
-                   Next
-               End Sub)
+        Ui.Untick(frm)
         Return Ui.Convert(frm, 0, boxes)
     End Function
 

@@ -82,6 +82,15 @@ Public Module Ui
         Return CType(frm.Controls.Find(name, True)(0), T)
     End Function
 
+    ''' <summary>Unticks the 기본 tab's boxes that the designer ticks, so that a job runs alone.</summary>
+    Public Sub Untick(frm As frmConv)
+        Run(Sub()
+                For Each b In {"chkTblConv", "chkBaseList", "chkCashYong", "chkSelfChart", "chkLtcConv", "chkConvJegoSetup"}
+                    Find(Of CheckBox)(frm, b).Checked = False
+                Next
+            End Sub)
+    End Sub
+
     ''' <summary>Ticks the named boxes on tab tabIndex, presses 변환 and returns the message boxes shown.</summary>
     Public Function Convert(frm As frmConv, tabIndex As Integer, ParamArray boxes As String()) As List(Of String)
         Return Run(Sub()
