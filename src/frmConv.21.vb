@@ -104,14 +104,14 @@ Partial Public Class frmConv
                     clR.Birth = Trim(dr2("wj_birthday") & "")
                 End If
                 clR.Age = Val(Strings.Left(NaiGaesan(Date.Now.ToString("yyyyMMdd"), clR.Jumin), 3))
-                ' Odd digits in the seventh character of the decrypted Jumin give "F"; anything
-                ' else, including an empty value, gives "M".
+                ' Odd digits in the seventh character of the decrypted Jumin give "M"; anything
+                ' else, including an empty value, gives "F".
                 Dim Sex As String = Mid(clR.Jumin, 7, 1)
                 Select Case Sex
                     Case "1", "3", "5", "7", "9"
-                        clR.Sex = "F"
-                    Case Else
                         clR.Sex = "M"
+                    Case Else
+                        clR.Sex = "F"
                 End Select
                 clR.Tel = Trim(dr2("eborn_tel") & "")
                 clR.Post = Trim(dr2("eborn_motherpost") & "")

@@ -41,6 +41,7 @@ Partial Public Class frmConv
             ' running the conversion again adds no duplicates.
             If modConv.ExistOp(oneResult.Chart, oneResult.Symd) Then
             Else
+                oneResult.Saup = SaupArr
                 modConv.SaveOp(oneResult)
             End If
         Next

@@ -38,7 +38,7 @@ Public Class CertTests2
     <Theory>
     <InlineData("chkSusul", "08", "0304", "20211105", "susul susul_chartnum susul_num susul_sujumin")>
     <InlineData("chkBorn", "10", "0401", "20211105", "born born_chartnum born_num born_motherjumin")>
-    <InlineData("chkEngBorn", "22", "0402", "20211105", "engborn eborn_chartnum eborn_num eborn_email")>
+    <InlineData("chkEngBorn", "22", "0402", "20211105", "engborn eborn_chartnum eborn_num eborn_email", "M")>
     <InlineData("chkJangsu", "20", "0403", "20211105", "jangsu js_chartnum js_num js_jangjumin")>
     <InlineData("chkSasan", "27", "0404", "20211105", "sasan ss_chart ss_num ss_sasancause")>
     <InlineData("chkRequest", "09", "0501", "20211105", "request request_chartnum request_num request_sujumin")>
@@ -47,13 +47,14 @@ Public Class CertTests2
     <InlineData("chkAdopt", "15", "0902", "19950102", "adopt ad_chart ad_yearnum ad_jumin")>
     <InlineData("chkAdopt", "15", "0902", "20211105", "adopt ad_chart ad_yearnum ad_jumin ad_version=20191224")>
     <InlineData("chkRecruit", "16", "0903", "20211105", "adopt ad_chart ad_yearnum ad_jumin")>
-    <InlineData("chkCovidsinsok", "31", "0928", "20220809", "covidcertificate cc_chart cc_num cc_testsample cc_type=31")>
-    <InlineData("chkCovidPCR", "33", "0932", "20220808", "covidcertificate cc_chart cc_num cc_testsample cc_type=33")>
-    Public Sub TypeConverts(box As String, gubun As String, form As String, version As String, detail As String)
+    <InlineData("chkCovidsinsok", "31", "0928", "20220809", "covidcertificate cc_chart cc_num cc_testsample cc_type=31 cc_sex=M")>
+    <InlineData("chkCovidPCR", "33", "0932", "20220808", "covidcertificate cc_chart cc_num cc_testsample cc_type=33 cc_sex=M")>
+    Public Sub TypeConverts(box As String, gubun As String, form As String, version As String, detail As String, Optional sex As String = "남")
         CertTests.Prepare(gubun, form, version, detail.Split(" "c))
         If box = "chkUrClient" Then Db.Legacy("jh") ' the insurer's name is looked up in jh
         Assert.Equal(Done, CertTests.Run(box))
         AssertConverted(form, version)
+        Assert.Equal(sex, Db.Scalar("SELECT cl_sex FROM certificatelist")) ' the resident number's 7th digit 1 is a man
     End Sub
 
     ' 요양급여의뢰서 takes chart, name and hospital name from its own row, not from jinlist and setup.

@@ -337,9 +337,9 @@ Public Class EmrTests
         Db.Table(Db.Clinic, "operation", {"op_auto INT AUTO_INCREMENT PRIMARY KEY"}.Concat(cols.Split(" "c).Select(Function(c) "op_" & c & " VARCHAR(100) NOT NULL DEFAULT ''")).ToArray())
         Db.Insert(Db.Clinic, "ot", "ot_chart", "00000123", "ot_ymd", "20240105", "ot_stime", "0930", "ot_susulmyung", "충수절제술")
         Db.Insert(Db.Clinic, "ot", "ot_chart", "00000124", "ot_ymd", "20240106", "ot_stime", "1300", "ot_susulmyung", "편도절제술")
-        Dim read = Function() Db.Rows(Db.Clinic, "SELECT op_chart, op_symd, op_stime, op_susulmyung FROM operation ORDER BY op_auto").Rows.Cast(Of DataRow).
+        Dim read = Function() Db.Rows(Db.Clinic, "SELECT op_saup, op_chart, op_symd, op_stime, op_susulmyung FROM operation ORDER BY op_auto").Rows.Cast(Of DataRow).
                        SelectMany(Function(r) r.ItemArray.Select(Function(v) v.ToString())).ToArray()
-        Dim expected = {"00000123", "20240105", "0930", "충수절제술", "00000124", "20240106", "1300", "편도절제술"}
+        Dim expected = {"01", "00000123", "20240105", "0930", "충수절제술", "01", "00000124", "20240106", "1300", "편도절제술"}
         Assert.Equal({Done}, Run("chkSusulConv"))
         Assert.Equal(expected, read())
         Assert.Equal({Done}, Run("chkSusulConv"))
