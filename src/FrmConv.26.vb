@@ -60,6 +60,7 @@ Partial Public Class frmConv
         End If
 
 
+        CertificateListRecordClear(clR)
         clR.Form = "0901"
         clR.Version = "19950102"
         clR.Formname = "의급연장신청서"

@@ -55,6 +55,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0108"
         clR.Version = "20240814"
         clR.Formname = "장애진단서"

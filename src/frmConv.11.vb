@@ -48,6 +48,7 @@ Partial Public Class frmConv
 
         ' Form code and name are set once and shared by every row. The per-row fields are
         ' overwritten on each pass.
+        CertificateListRecordClear(clR)
         clR.Form = "0109"
         clR.Formname = "근로능력평가진단서"
 

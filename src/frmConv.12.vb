@@ -45,6 +45,7 @@ Partial Public Class frmConv
         End If
 
 
+        CertificateListRecordClear(clR)
         clR.Form = "0201"
         clR.Version = "20211105"
         clR.Formname = "진료소견서"

@@ -44,6 +44,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0203"
         clR.Version = "19950102"
         clR.Formname = "방사선소견서"

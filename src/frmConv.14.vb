@@ -66,6 +66,7 @@ Partial Public Class frmConv
 
         ' The form code and name are set once for the whole run. clR.Formname also starts the
         ' error log text written for a failing entry.
+        CertificateListRecordClear(clR)
         clR.Form = "0205"
         clR.Formname = "장기요양소견서"
         ' This check comes after the jinlist query, so the query runs even when there is no

@@ -71,6 +71,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         With clR
             .Form = "0206"            'in - 서식정보
             .Version = "20211105"

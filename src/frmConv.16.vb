@@ -50,6 +50,7 @@ Partial Public Class frmConv
 
         ' Form code and version pick both the form that is downloaded and the form that the
         ' existing-certificate check looks at.
+        CertificateListRecordClear(clR)
         clR.Form = "0208" : clR.Version = "20211105" : clR.Formname = "시각장애소견서"
 
         ' Without the detail table there is nothing to fill the form from.

@@ -51,6 +51,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0302"
         clR.Version = "20211105"
         clR.Formname = "진료확인서"

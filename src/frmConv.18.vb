@@ -45,6 +45,7 @@ Partial Public Class frmConv
 
         ' Form code, version and name are fixed for the whole run. Per-row fields are overwritten
         ' on each pass.
+        CertificateListRecordClear(clR)
         clR.Form = "0303"
         clR.Version = "20211105"
         clR.Formname = "통원확인서"

@@ -52,6 +52,7 @@ Partial Public Class frmConv
 
         ' clR is shared by every row. Each row overwrites the fields it uses, and Form and Version
         ' stay fixed for the whole run.
+        CertificateListRecordClear(clR)
         clR.Form = "0304"
         clR.Version = "20211105"
         clR.Formname = "수술확인서"

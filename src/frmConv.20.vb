@@ -60,6 +60,7 @@ Partial Public Class frmConv
 
         ' These clR values are used by the form download, the existence check and the error log,
         ' so they must be set before the loop.
+        CertificateListRecordClear(clR)
         clR.Form = "0401"
         clR.Version = "20211105"
         clR.Formname = "출생증명서"

@@ -45,6 +45,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0402"
         clR.Version = "20211105"
         clR.Formname = "영문출생증명서"

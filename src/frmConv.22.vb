@@ -47,6 +47,7 @@ Partial Public Class frmConv
 
         ' The form id and version must be set before FormDownLoad, which reads them. They are set
         ' once for the whole run.
+        CertificateListRecordClear(clR)
         clR.Form = "0403"
         clR.Version = "20211105"
         clR.Formname = "장애인증명서"

@@ -49,6 +49,7 @@ Partial Public Class frmConv
             SASANTable = Nothing
             Return False
         End If
+        CertificateListRecordClear(clR)
         clR.Form = "0404"
         clR.Version = "20211105"
         clR.Formname = "사산증명서"

@@ -59,6 +59,7 @@ Partial Public Class frmConv
 
 
         '' 변환정보
+        CertificateListRecordClear(clR)
         clR.Form = "0501"
         clR.Version = "20211105"
         clR.Formname = "진료의뢰서"

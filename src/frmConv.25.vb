@@ -57,6 +57,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0502"
         clR.Version = "20211105"
         clR.Formname = "의료급여의뢰서"

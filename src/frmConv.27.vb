@@ -57,6 +57,7 @@ Partial Public Class frmConv
         ' download.
         If TableExist(myCon, "", WSREC.DBDir, "adopt", False) = False Then Return False
 
+        CertificateListRecordClear(clR)
         clR.Form = "0902"
         clR.Formname = "공무원채용신검"
 

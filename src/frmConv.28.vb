@@ -38,6 +38,7 @@ Partial Public Class frmConv
                 Return False
             End If
 
+            CertificateListRecordClear(clR)
             With clR
                 .Form = "0928"
                 .Version = "20220809"
@@ -175,6 +176,7 @@ Partial Public Class frmConv
                 Return False
             End If
 
+            CertificateListRecordClear(clR)
             With clR
                 .Form = "0932"
                 .Version = "20220808"

@@ -54,6 +54,7 @@ Partial Public Class frmConv
         End If
 
         '양식정보 다운로드
+        CertificateListRecordClear(clR)
         With clR
             .Form = "0101"
             .Version = "20211105"

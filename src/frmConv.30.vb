@@ -172,6 +172,7 @@ Partial Public Class frmConv
         End If
 
         ' These must be set before FormDownLoad, which is passed the form code and version.
+        CertificateListRecordClear(clR)
         clR.Form = "0503"
         clR.Version = "20210119"
         clR.Formname = "요양급여의뢰서"

@@ -45,6 +45,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0207"
         clR.Version = "20211105"
         clR.Formname = "안저소견서"

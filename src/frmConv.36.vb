@@ -44,6 +44,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0301"
         clR.Version = "20211105"
         clR.Formname = "입원확인서"

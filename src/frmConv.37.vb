@@ -53,6 +53,7 @@ Partial Public Class frmConv
 
         If TableExist(myCon, "", WSREC.DBDir, "adopt", False) = False Then Return False
 
+        CertificateListRecordClear(clR)
         clR.Form = "0903"
         clR.Version = "20211105"
         clR.Formname = "일반채용신검"

@@ -56,6 +56,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         With clR
             .Form = "0102"            '프린트 서식의 폼 이름
             .Version = "20211105"            '서식 버전
@@ -161,7 +162,7 @@ Partial Public Class frmConv
             WBirth = ""
             WBaldate2 = ""
             If Trim(clR.Balhang) <> "" Then
-                If IsDate(clR.Balhang) = True Then
+                If Is_Date(clR.Balhang) = True Then
                     WD = Date.ParseExact(clR.Balhang, "yyyyMMdd", System.Globalization.CultureInfo.CurrentCulture)
                     ' ParseExact turns "20211105" into "11052021", the MMddyyyy layout of the dt
                     ' fields. Empty or non-date values stay "".
@@ -171,7 +172,7 @@ Partial Public Class frmConv
                 End If
             End If
             If Trim(clR.Ymd) <> "" Then
-                If IsDate(clR.Ymd) = True Then
+                If Is_Date(clR.Ymd) = True Then
                     WD = Date.ParseExact(clR.Ymd, "yyyyMMdd", System.Globalization.CultureInfo.CurrentCulture)
                     WJrdate = WD.ToString("MMddyyyy")
                 Else
@@ -179,7 +180,7 @@ Partial Public Class frmConv
                 End If
             End If
             If clR.Birth <> "" Then
-                If IsDate(clR.Birth) = True Then
+                If Is_Date(clR.Birth) = True Then
                     WD = Date.ParseExact(clR.Birth, "yyyyMMdd", System.Globalization.CultureInfo.CurrentCulture)
                     WBirth = WD.ToString("MMddyyyy")
                 Else
@@ -187,7 +188,7 @@ Partial Public Class frmConv
                 End If
             End If
             If Trim(r2("eng_balymd") & "") <> "" Then
-                If IsDate(r2("eng_balymd") & "") = True Then
+                If Is_Date(r2("eng_balymd") & "") = True Then
                     WD = Date.ParseExact(Trim(r2("eng_balymd") & ""), "yyyyMMdd", System.Globalization.CultureInfo.CurrentCulture)
                     WBaldate2 = WD.ToString("MMddyyyy")
                 Else

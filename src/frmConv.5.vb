@@ -35,6 +35,7 @@ Partial Public Class frmConv
             dt = Nothing
             Return False
         End If
+        CertificateListRecordClear(clR)
         clR.Form = "0103"
         clR.Version = "20211105"
         clR.Formname = "상해진단서"

@@ -53,6 +53,7 @@ Partial Public Class frmConv
 
         ' Form and Version are fixed and are used both to download the form and to look up
         ' existing certificates.
+        CertificateListRecordClear(clR)
         With clR
             .Form = "0104"
             .Version = "20211105"

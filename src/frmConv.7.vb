@@ -70,9 +70,12 @@ Partial Public Class frmConv
 
         ' Form code and version are passed to FormDownLoad, FormAttrDownLoad and
         ' CertificateListExist, so they must be set before those calls.
+        CertificateListRecordClear(clR)
         clR.Form = "0105"
         clR.Version = "19950103"
         clR.Formname = "사망진단서"
+        ' Each entry starts again from this record, so an entry with no second doctor keeps none.
+        Dim clEmpty As CertificateListRecord = clR
 
         ' Without jnsamang there is no detail to join, so the run stops. Form attributes are
         ' downloaded only when the form download reports success.
@@ -92,6 +95,7 @@ Partial Public Class frmConv
             ' DoEvents lets the progress bar repaint during the loop. It also lets other form
             ' events run between records.
             Application.DoEvents()
+            clR = clEmpty
             I = I + 1
             Bar.Text = "사망진단서 ( " & I & " / " & RecCount & " ) " & Trim(Row.Item("jl_num") & "") & " " & Trim(Row.Item("jl_chart") & "") & " " & Trim(Row.Item("jl_suname") & "")
             ' RecCount is at least 1 here because of the check above, so there is no division by

@@ -48,6 +48,7 @@ Partial Public Class frmConv
             Return False
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0106"
         clR.Version = "20211105"
         clR.Formname = "후유장애진단서"

@@ -53,6 +53,7 @@ Partial Public Class frmConv
             Exit Function
         End If
 
+        CertificateListRecordClear(clR)
         clR.Form = "0107"
         clR.Version = "20211105" '/  서식Version
         clR.Formname = "건강진단서" '/  서식명

@@ -265,10 +265,11 @@ Module modConv
     End Function
 
     ''' <summary>
-    ''' Leaves piboName, piboJumin and the fields from Jungno onward unchanged, so a reused record
-    ''' carries those over.
+    ''' Each converter empties the shared record before it sets its form. piboName, piboJumin,
+    ''' HosKiho and the fields from Jungno to Weibgu are left as they are: only 요양급여의뢰서 reads
+    ''' them, and it sets them for every entry.
     ''' </summary>
-    Private Sub CertificateListRecordClear(ByRef clR As CertificateListRecord)
+    Public Sub CertificateListRecordClear(ByRef clR As CertificateListRecord)
         clR.Saup = "" '사업자번호
         clR.Form = "" '서식종류
         clR.Version = "" '버전
@@ -308,6 +309,7 @@ Module modConv
         clR.HosTel = "" '전화번호
         clR.HosFax = "" '팩스번호
         clR.Username = "" '사용자 이름
+        clR.Etc2 = ""
     End Sub
 
     Public Sub CertificateListAttrRecordClear(ByRef claR As CertificateListAttrRecord)

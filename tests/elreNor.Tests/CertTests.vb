@@ -118,6 +118,37 @@ Public Class CertTests
         Assert.Equal("0", Db.Scalar("SELECT COUNT(*) FROM cerlist"))
     End Sub
 
+    ' One press over 사망진단서 2024000002 (with a second doctor), 2024000001 (without) and then 장기기증: each
+    ' certificate holds only its own entry's values, none of the second doctor or the 사망진단서 title carried on.
+    <Fact>
+    Public Sub EachCertificateStartsFromAnEmptyRecord()
+        Prepare("05", "0105", "19950103", {"jnsamang", "jnsamang_chartnum", "jnsamang_num", "jnsamang_jumin"})
+        Db.Insert(Db.Clinic, "doctor", "doctor_saup", "01", "doctor_meonheo", "67890", "doctor_name", "박의사", "doctor_kwamok", "02", "doctor_etc4", "L-2", "doctor_ymd", "20200101")
+        Db.Legacy("jang")
+        Db.Insert(Db.Central, "certification.certificateform", "cf_form", "0106", "cf_version", "20211105", "cf_formname", "서식", "cf_file", New Byte() {65})
+        For Each entry In {"05 2024000002 jnsamang jnsamang_chartnum jnsamang_num jnsamang_meonheo 67890", "18 2024000003 jang jang_chart jang_num jang_jumin 0"}
+            Dim e = entry.Split(" "c)
+            Db.Insert(Db.Clinic, "jinlist", "jl_gubun", e(0), "jl_dc", "0", "jl_ymd", "20240105", "jl_num", e(1), "jl_saup", "01", "jl_chart", Chart, "jl_meonheo", "12345")
+            Db.Insert(Db.Clinic, e(2), e(3), Chart, e(4), e(1), e(5), e(6))
+        Next
+        Assert.Equal(Done, Run("chkSamang", "chkJang"))
+        Dim cl = Db.Rows(Db.Clinic, "SELECT CONCAT_WS('|', cl_num, cl_etc2, cl_license2, cl_kwamok2) FROM certificatelist ORDER BY cl_num")
+        Assert.Equal({"2024000001|사망진단서(시체검안서)||", "2024000002|사망진단서(시체검안서)|L-2|02", "2024000003|||"}, cl.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
+    End Sub
+
+    ' 영문진단서 writes its yyyyMMdd dates (jl_ymd, eng_ymd, wj_birthday, eng_balymd) month first; text that is no date gives "".
+    <Theory>
+    <InlineData("20211020", "10202021")>
+    <InlineData("2021", "")>
+    Public Sub EngJindanWritesItsDatesMonthFirst(balymd As String, written As String)
+        Prepare("19", "0102", "20211105", {"engjindan", "eng_chartnum", "eng_num", "eng_sujumin", "eng_ymd=20211104", "eng_balymd=" & balymd})
+        Layout("0102", "20211105", "dt영문발행일", "dt영문진단일", "dt영문생년월일", "dt영문발병일")
+        Db.Exec(Db.Clinic, "UPDATE jinlist SET jl_ymd = '20211105'")
+        Db.Exec(Db.Clinic, "UPDATE wj SET wj_birthday = '19850312'")
+        Assert.Equal(Done, Run("chkEngJindan"))
+        Assert.Equal({"dt영문발병일=" & written, "dt영문발행일=11052021", "dt영문생년월일=03121985", "dt영문진단일=11042021"}, OtherFields())
+    End Sub
+
     ' 장기요양소견서: jg_version "20230301" takes the 20230927 layout, whose answers are jg_formtext's fields split by
     ' ChrW(2) (69 = 의사소견); each of MMSE, GDS and CDR (56-58) ticks its own box when given.
     <Fact>
