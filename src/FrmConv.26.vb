@@ -54,7 +54,7 @@ Partial Public Class frmConv
         End Try
 
         ' With no matching requests, the function returns before any form setup or download.
-        If myDt.Rows.Count = 0 Then
+        If myDt Is Nothing OrElse myDt.Rows.Count = 0 Then
             myDt = Nothing
             Return False
         End If

@@ -41,7 +41,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.GnroJindanConv()", SQL, True)
         End Try
 
-        If DtTemp.Rows.Count = 0 Then
+        If DtTemp Is Nothing OrElse DtTemp.Rows.Count = 0 Then
             DtTemp = Nothing
             Return False
         End If

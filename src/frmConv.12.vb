@@ -39,7 +39,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.SogoenConv()", SqlStr, True)
         End Try
 
-        If DtSelect.Rows.Count = 0 Then
+        If DtSelect Is Nothing OrElse DtSelect.Rows.Count = 0 Then
             DtSelect = Nothing
             Return False
         End If

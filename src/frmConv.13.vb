@@ -39,7 +39,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.BSogoenConv()", fsql, True)
         End Try
 
-        If dTable.Rows.Count = 0 Then
+        If dTable Is Nothing OrElse dTable.Rows.Count = 0 Then
             dTable = Nothing
             Return False
         End If

@@ -260,9 +260,9 @@ Partial Public Class frmConv
                                 ' characters long; otherwise ck_1_chk21 gets whatever character
                                 ' ends it.
                                 CLADataConv("ck_1_chk21", Microsoft.VisualBasic.Right(Trim(.Item("jg_1_chk") & ""), 1))
-                                CLADataConv("tx_2_a_txt1", Trim(.Item("jg_2_a_txt1")))
-                                CLADataConv("tx_2_a_txt2", Trim(.Item("jg_2_a_txt2")))
-                                CLADataConv("tx_2_a_txt3", Trim(.Item("jg_2_a_txt3")))
+                                CLADataConv("tx_2_a_txt1", Trim(.Item("jg_2_a_txt1") & ""))
+                                CLADataConv("tx_2_a_txt2", Trim(.Item("jg_2_a_txt2") & ""))
+                                CLADataConv("tx_2_a_txt3", Trim(.Item("jg_2_a_txt3") & ""))
 
                                 ' Each onset date is used only when it is exactly 8 characters
                                 ' long. Left 4, Mid 5,2 and Mid 7,2 split it into year, month and

@@ -65,7 +65,7 @@ Partial Public Class frmConv
         End Try
 
         ' With no matching records, nothing is converted and False is returned.
-        If SQLResults.Rows.Count <> 0 Then
+        If SQLResults IsNot Nothing AndAlso SQLResults.Rows.Count <> 0 Then
         Else
             SQLResults = Nothing
             Return False

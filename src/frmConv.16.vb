@@ -43,7 +43,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.SigagSogoenConv()", mySQL, True)
         End Try
 
-        If myList.Rows.Count = 0 Then
+        If myList Is Nothing OrElse myList.Rows.Count = 0 Then
             myList = Nothing
             Return False
         End If

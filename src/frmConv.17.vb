@@ -46,7 +46,7 @@ Partial Public Class frmConv
         End Try
 
         ' No matching rows means nothing is converted and the caller gets False.
-        If wjTable.Rows.Count = 0 Then
+        If wjTable Is Nothing OrElse wjTable.Rows.Count = 0 Then
             wjTable = Nothing
             Return False
         End If

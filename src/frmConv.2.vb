@@ -140,7 +140,7 @@ Partial Public Class frmConv
         Catch sx As Exception
             ErrLog("csp제증명Conv", "Frm제증명Con.CLADataConv()", tSql, True)
         End Try
-        drC.Dispose()
+        If drC IsNot Nothing Then drC.Dispose()
         drC = Nothing
     End Sub
 

@@ -53,7 +53,7 @@ Partial Public Class frmConv
         End Try
 
         ' Stops before any form download when there is nothing to convert.
-        If dtList.Rows.Count = 0 Then
+        If dtList Is Nothing OrElse dtList.Rows.Count = 0 Then
             dtList = Nothing
             Return False
         End If

@@ -40,7 +40,7 @@ Partial Public Class frmConv
         End Try
 
         ' With no matching rows, nothing is downloaded and JindanListConv is not run.
-        If dt.Rows.Count = 0 Then
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then
             dt = Nothing
             Return False
         End If

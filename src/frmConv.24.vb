@@ -52,7 +52,7 @@ Partial Public Class frmConv
         End Try
 
         '' 자료유무 체크
-        If dt.Rows.Count = 0 Then
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then
             dt = Nothing
             Return False
         End If

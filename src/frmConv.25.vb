@@ -52,7 +52,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.UrClientConv()", sSQL, True)
         End Try
         ' With no matching records, nothing is prepared or downloaded.
-        If dt1.Rows.Count = 0 Then
+        If dt1 Is Nothing OrElse dt1.Rows.Count = 0 Then
             dt1 = Nothing
             Return False
         End If

@@ -30,7 +30,7 @@ Partial Public Class frmConv
         Catch ex As Exception
             ErrLog("csp제증명Conv", "Frm제증명Conv.Covid19sinsokConv()", sSql, True)
         End Try
-        If Dt.Rows.Count = 0 Then
+        If Dt Is Nothing OrElse Dt.Rows.Count = 0 Then
             Dt = Nothing
             Return False
         Else
@@ -85,6 +85,8 @@ Partial Public Class frmConv
                             clR.Sex = "남"
                         Case "F"
                             clR.Sex = "여"
+                        Case Else
+                            clR.Sex = ""
                     End Select
                     clR.Tel = Trim(.Item("wj_tel") & "")
                     clR.Post = Trim(.Item("wj_post") & "")
@@ -168,7 +170,7 @@ Partial Public Class frmConv
         Catch ex As Exception
             ErrLog("csp제증명Conv", "Frm제증명Conv.Covid19PCRConv()", sSql, True)
         End Try
-        If Dt.Rows.Count = 0 Then
+        If Dt Is Nothing OrElse Dt.Rows.Count = 0 Then
             Dt = Nothing
             Return False
         Else
@@ -223,6 +225,8 @@ Partial Public Class frmConv
                             clR.Sex = "남"
                         Case "F"
                             clR.Sex = "여"
+                        Case Else
+                            clR.Sex = ""
                     End Select
                     clR.Tel = Trim(.Item("wj_tel") & "")
                     clR.Post = Trim(.Item("wj_post") & "")

@@ -30,7 +30,7 @@ Partial Public Class frmConv
                 End Try
                 ' The early exit also keeps TotalCnt above zero, so the progress division below
                 ' never divides by zero.
-                If MyData.Rows.Count = 0 Then
+                If MyData Is Nothing OrElse MyData.Rows.Count = 0 Then
                     MyData = Nothing
                     Exit Sub
                 End If
@@ -192,7 +192,7 @@ Partial Public Class frmConv
             Catch ex As Exception
                 ErrLog("csp" & "제증명Conv", "Frm제증명Conv.SoConv()", strSQL, True)
             End Try
-            If MyData.Rows.Count = 0 Then
+            If MyData Is Nothing OrElse MyData.Rows.Count = 0 Then
                 MyData = Nothing
                 Exit Sub
             End If

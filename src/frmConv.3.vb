@@ -44,7 +44,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.IlbanConv()", lb_Query, True)
         End Try
         ' No matching certificates means nothing to convert, so False is returned.
-        If lb_Dt.Rows.Count = 0 Then
+        If lb_Dt Is Nothing OrElse lb_Dt.Rows.Count = 0 Then
             Return False
         End If
 

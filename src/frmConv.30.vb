@@ -32,7 +32,7 @@ Partial Public Class frmConv
                 ErrLog("csp제증명Conv", "Frm제증명Conv.JinConv()", sSql, True)
             End Try
 
-            If dt.Rows.Count = 0 Then
+            If dt Is Nothing OrElse dt.Rows.Count = 0 Then
                 dt = Nothing
                 Exit Sub
             End If

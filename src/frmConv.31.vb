@@ -25,9 +25,9 @@ Partial Public Class frmConv
             cspModCommon.modCommon.ErrLog("csp제증명Conv", ex.Message, SqlStr, True)
         End Try
 
-        ' Returns without the DELETE below when the server has no rows, so an empty server table
-        ' leaves the local one as it was.
-        If dT.Rows.Count = 0 Then
+        ' Returns without the DELETE below when the server has no rows or cannot be read, so the
+        ' local table is then left as it was.
+        If dT Is Nothing OrElse dT.Rows.Count = 0 Then
             dT = Nothing
             Exit Sub
         End If
@@ -98,7 +98,7 @@ Partial Public Class frmConv
             cspModCommon.modCommon.ErrLog("csp제증명Conv", "Frm제증명Conv.AttrItemDownLoad()", SqlStr, True)
         End Try
 
-        If dT.Rows.Count = 0 Then
+        If dT Is Nothing OrElse dT.Rows.Count = 0 Then
             dT = Nothing
             Exit Sub
         End If
@@ -113,7 +113,7 @@ Partial Public Class frmConv
         For Each dR As DataRow In dT.Rows()
             cai_attrcode = Trim(dR("cai_attrcode") & "")
             cai_seq = Trim(dR("cai_seq"))
-            cai_item = Trim(dR("cai_item"))
+            cai_item = Trim(dR("cai_item") & "")
 
             Try
                 insSQL = " REPLACE INTO certificateattrsitem"

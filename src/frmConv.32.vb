@@ -438,7 +438,7 @@ AND ch_outage = 0 ;", RealNum, RealNum)
                         Bar.Text = RealNum & " 테이블 변환 완료 (" & Bar.Value & "%)"
                     End If
                 Catch ex As Exception
-
+                    modCommon.ErrLog2(Query + vbCrLf + ex.Message, True)
                 End Try
 
             Next

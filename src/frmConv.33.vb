@@ -185,7 +185,7 @@ Partial Public Class frmConv
                 Bar.PerformStep()
                 ' Each notice is marked read under the key nt_ymd followed by nt_time. Repeated
                 ' keys just rewrite "1".
-                IniFile_Write(iniFile, "Notice", Trim(rw.Item("nt_ymd") & "") & Trim(rw.Item("nt_time")), "1")
+                IniFile_Write(iniFile, "Notice", Trim(rw.Item("nt_ymd") & "") & Trim(rw.Item("nt_time") & ""), "1")
                 Bar.Text = "공지사항 변환중1...." & Bar.Value & "/" & iCnt
             Next
             Bar.Refresh()

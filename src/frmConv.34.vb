@@ -18,7 +18,7 @@ Partial Public Class frmConv
             ' Only forms not yet flagged with mrf_etc3 = '2' are read. The flag is set after a
             ' successful conversion, so a rerun skips forms that are already converted.
             Sql = " SELECT mrf_code, mrf_xml, mrf_file FROM mrform "
-            Sql = Sql & "WHERE mrf_etc3 <> '2' "
+            Sql = Sql & "WHERE IFNULL(mrf_etc3, '') <> '2' "
             Sql = Sql & " ORDER BY mrf_code ASC"
             DtTmp = modCommon.My_SELECT(myCon, Sql, "emr")
         Catch ex As Exception
@@ -69,6 +69,9 @@ Partial Public Class frmConv
                 ' text. That is why the file is checked rather than the return value.
                 If Dir(XmlFile) <> "" Then
                     XmlPropertyLoad(FormCode, XmlFile)
+                Else
+                    ' A form with no design keeps no fields of the form before it.
+                    Me.sprAttribute.ActiveSheet.ClearRange(0, 0, Me.sprAttribute.ActiveSheet.RowCount, Me.sprAttribute.ActiveSheet.ColumnCount, True)
                 End If
 
                 fileToSpread(FssFile)
@@ -80,7 +83,9 @@ Partial Public Class frmConv
 
                 Me.sprForm.Save(FssFile, False)
 
-                If FssFile <> "" Then
+                ' Only a form that had a sheet gets one back: for any other, sprForm still holds the
+                ' sheet of the form before it.
+                If row.IsNull("mrf_file") = False AndAlso CType(row("mrf_file"), Byte()).Length > 0 Then
                     Dim imgbytes As Byte()
                     imgbytes = CompressByte(FssFile)
                     Sql2 = " UPDATE mrform" _
@@ -253,7 +258,7 @@ Partial Public Class frmConv
 
                 InsertAttribute(oDom, Named, "Name", mntxt.Name)
                 InsertAttribute(oDom, Named, "Type", mntxt.Type)
-                InsertAttribute(oDom, Named, "InputType", mntxt.Type)
+                InsertAttribute(oDom, Named, "InputType", mntxt.inputType)
 
                 InsertAttribute(oDom, Named, "Value", mntxt.Value)
 
@@ -504,11 +509,14 @@ DELETE FROM baselist WHERE bl_gubun = '청구' AND bl_code = '테스트' "
                     Kill(FssFile)
                 End If
 
-                BLOBLoad(Me.rtxtForm, row("form_xml"), XmlFile, 0)
-                blobToFile(row("form_form"), FssFile)
+                If IsDBNull(row("form_xml")) = False Then BLOBLoad(Me.rtxtForm, row("form_xml"), XmlFile, 0)
+                If row.IsNull("form_form") = False Then blobToFile(row("form_form"), FssFile)
 
                 If Dir(XmlFile) <> "" Then
                     XmlPropertyLoad(FormCode, XmlFile)
+                Else
+                    ' A form with no design keeps no fields of the form before it.
+                    Me.sprAttribute.ActiveSheet.ClearRange(0, 0, Me.sprAttribute.ActiveSheet.RowCount, Me.sprAttribute.ActiveSheet.ColumnCount, True)
                 End If
 
                 If Dir(FssFile) <> "" Then
@@ -533,7 +541,7 @@ DELETE FROM baselist WHERE bl_gubun = '청구' AND bl_code = '테스트' "
                             ' Cells drawn as an empty type with a background image become image
                             ' cells holding that image. The image is passed through imgForm on the
                             ' way.
-                            If UCase(.Cells(R, C).CellType.ToString) = "EMPTYCELLTYPE" Then
+                            If UCase(.Cells(R, C).CellType.ToString) = "EMPTYCELLTYPE" AndAlso CType(.Cells(R, C).CellType, FarPoint.Win.Spread.CellType.EmptyCellType).BackgroundImage IsNot Nothing Then
 
                                 Dim ect As FarPoint.Win.Spread.CellType.EmptyCellType = New FarPoint.Win.Spread.CellType.EmptyCellType
                                 ect = CType(.Cells(R, C).CellType, FarPoint.Win.Spread.CellType.EmptyCellType)
@@ -560,6 +568,8 @@ DELETE FROM baselist WHERE bl_gubun = '청구' AND bl_code = '테스트' "
                     Sql = "UPDATE ilbanform SET "
                     Sql = Sql & " form_xml = '" & MySqlHelper.EscapeString(Me.rtxtForm.Text) & "' "
                     Sql = Sql & " ,form_etc1= '1' "
+                    ' The sheet, with its image cells, goes back too for a form that had one.
+                    If row.IsNull("form_form") = False AndAlso CType(row("form_form"), Byte()).Length > 0 Then Sql = Sql & " ,form_form = " & modCommon.Blob_To_Str(System.IO.File.ReadAllBytes(FssFile)) & " "
                     Sql = Sql & " WHERE form_gubun = '100' "
                     Sql = Sql & " AND form_code = '" & MySqlHelper.EscapeString(FormCode) & "' "
                     ' form_code and form_dup together pick the single row. A code can appear more

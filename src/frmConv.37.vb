@@ -46,7 +46,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.RecruitConv()", strSql, True)
         End Try
 
-        If RdsRec.Rows.Count = 0 Then
+        If RdsRec Is Nothing OrElse RdsRec.Rows.Count = 0 Then
             RdsRec = Nothing
             Return False
         End If

@@ -51,7 +51,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.EngJindanConv()", mySql1, True)
         End Try
 
-        If dt1.Rows.Count = 0 Then
+        If dt1 Is Nothing OrElse dt1.Rows.Count = 0 Then
             dt1 = Nothing
             Return False
         End If

@@ -31,7 +31,7 @@ Partial Public Class frmConv
         Catch ex As Exception
             ErrLog("csp제증명Conv", "Frm제증명Conv.SangheiConv()", stSql, True)
         End Try
-        If dt.Rows.Count = 0 Then
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then
             dt = Nothing
             Return False
         End If

@@ -46,7 +46,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.ByongsaConv()", strSql, True)
         End Try
         '결과변수 존재 검사
-        If (jl_rsTmp.Rows.Count = 0) Then
+        If (jl_rsTmp Is Nothing OrElse jl_rsTmp.Rows.Count = 0) Then
             jl_rsTmp = Nothing
             Return False
         End If

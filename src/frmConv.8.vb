@@ -43,7 +43,7 @@ Partial Public Class frmConv
             ErrLog("csp제증명Conv", "Frm제증명Conv.JangConv()", SQL, True)
         End Try
         ' With no matching records, the form download and all later steps are skipped.
-        If dt.Rows.Count = 0 Then
+        If dt Is Nothing OrElse dt.Rows.Count = 0 Then
             dt = Nothing
             Return False
         End If

@@ -47,7 +47,7 @@ Partial Public Class frmConv
         End Try
 
         ' With no source rows, the function ends before any form download.
-        If Rs.Rows.Count = 0 Then
+        If Rs Is Nothing OrElse Rs.Rows.Count = 0 Then
             Rs = Nothing
             HilbanConv = False
             Exit Function

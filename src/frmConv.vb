@@ -274,10 +274,9 @@ EndLine:
             Sql += "'" & SqlText(Replace(clR.Num, "-", "")) & "' , '" & SqlText(clR.Chart) & "' , '" & SqlText(clR.Yuhyung) & "' , '" & SqlText(clR.Suname) & "' , " & Encryptsql(Replace(clR.Jumin, "-", "")) & " , "
 
             Sql += " '" & SqlText(Replace(clR.Birth, "-", "")) & "' , '" & SqlText(clR.Age) & "' , '" & SqlText(clR.Sex) & "' , '" & SqlText(clR.Tel) & "' , '" & SqlText(Replace(clR.Post, "-", "")) & "' , "
-            ' Val reads only the leading digits, so a date with hyphens loses everything after the
-            ' year. For example, "2013-01-22" gives 2013, which is stored as "00002013". An empty
-            ' value is stored as "00000000".
-            Sql += "'" & SqlText(clR.Juso) & "' , '" & Format(Val(clR.Ymd), "00000000") & "' , '" & SqlText(clR.Balhang) & "' , '" & SqlText(clR.Jinchal) & "' , '" & SqlText(clR.Meonheo) & "' , "
+            ' Hyphens are removed before Val reads the digits, so "2013-01-22" is stored as
+            ' "20130122". An empty value is stored as "00000000".
+            Sql += "'" & SqlText(clR.Juso) & "' , '" & Format(Val(Replace(clR.Ymd, "-", "")), "00000000") & "' , '" & SqlText(clR.Balhang) & "' , '" & SqlText(clR.Jinchal) & "' , '" & SqlText(clR.Meonheo) & "' , "
 
             Sql += " '" & SqlText(clR.License) & "' , '" & SqlText(clR.DoctorName) & "' , '" & SqlText(clR.Kwamok) & "' , '" & SqlText(clR.KwamokName) & "' , '" & SqlText(clR.Jinchal2) & "' , "
             Sql += "'" & SqlText(clR.Meonheo2) & "'  , '" & SqlText(clR.License2) & "' , '" & SqlText(clR.DoctorName2) & "' , '" & SqlText(clR.Kwamok2) & "' , '" & SqlText(clR.KwamokName2) & "' , "

@@ -379,7 +379,7 @@ Module modConv
             ErrLog("csp제증명Conv", "mod제증명Conv.HosInfoSeek()", query, True)
         End Try
 
-        If DT.Rows.Count = 0 Then
+        If DT Is Nothing OrElse DT.Rows.Count = 0 Then
             HosInfoSeek = ""
         Else
             HosInfoSeek = Trim(DT.Rows(0)("su_value") & "")
@@ -411,7 +411,7 @@ Module modConv
             ErrLog("csp제증명Conv", "mod제증명Conv.DocInfoSeek()", query, True)
         End Try
 
-        If DT.Rows.Count = 0 Then
+        If DT Is Nothing OrElse DT.Rows.Count = 0 Then
             DT = Nothing
             DocInfoSeek = False
         Else
@@ -491,7 +491,7 @@ Module modConv
         Catch ex As Exception
             ErrLog2(query, True)
         End Try
-        If DT.Rows.Count = 0 Then   '데이터 없음
+        If DT Is Nothing OrElse DT.Rows.Count = 0 Then   '데이터 없음
             CerListExist = False
             DT = Nothing
         Else
@@ -515,7 +515,7 @@ Module modConv
             ErrLog("csp제증명Conv", "mod제증명Conv.MaxSeqSeek()", query, True)
         End Try
 
-        If DT.Rows.Count = 0 Then
+        If DT Is Nothing OrElse DT.Rows.Count = 0 Then
             MaxSeqSeek = 0
         Else
             MaxSeqSeek = DT.Rows(0)("seq") + 1
@@ -537,7 +537,7 @@ Module modConv
         Catch ex As Exception
             ErrLog("csp제증명Conv", "mod제증명Conv.BoMyungSeek()", query, True)
         End Try
-        If DT.Rows.Count = 0 Then
+        If DT Is Nothing OrElse DT.Rows.Count = 0 Then
             BoMyungSeek = ""
         Else
             BoMyungSeek = Trim(DT.Rows(0)("jh_saupmyung") & "")
@@ -599,7 +599,7 @@ Module modConv
         Catch ex As Exception
             ErrLog2(query, True)
         End Try
-        If DT.Rows.Count = 0 Then
+        If DT Is Nothing OrElse DT.Rows.Count = 0 Then
             DoctorSaupSeek = "01"
         Else
             DoctorSaupSeek = Trim(DT.Rows(0)("doctor_saup") & "")

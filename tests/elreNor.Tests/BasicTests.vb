@@ -112,14 +112,15 @@ Public Class BasicTests
         Db.Reset()
         Dim ini = Path.Combine(Db.Folder, "Notice.ini")
         File.Delete(ini)
-        Db.Table(Db.Clinic, "nt", "nt_ymd", "nt_time")
+        Db.Table(Db.Clinic, "nt", "nt_ymd", "nt_time VARCHAR(4) NULL")
         Db.Table(Db.Clinic, "noticehosp", "nh_auto INT NOT NULL")
         Db.Insert(Db.Clinic, "nt", "nt_ymd", "20240105", "nt_time", "1400")
         Db.Insert(Db.Clinic, "nt", "nt_ymd", "20240102", "nt_time", "0930")
+        Db.Insert(Db.Clinic, "nt", "nt_ymd", "20240103", "nt_time", DBNull.Value)
         Db.Insert(Db.Clinic, "noticehosp", "nh_auto", 12)
         Db.Insert(Db.Clinic, "noticehosp", "nh_auto", 7)
         ConvertAlone("chkNt")
-        Assert.Equal({"[Notice]", "202401020930=1", "202401051400=1", "[HNotice]", "7=1", "12=1"},
+        Assert.Equal({"[Notice]", "202401020930=1", "20240103=1", "202401051400=1", "[HNotice]", "7=1", "12=1"},
                      File.ReadAllLines(ini).Where(Function(l) l.Trim() <> ""))
     End Sub
 

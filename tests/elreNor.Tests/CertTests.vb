@@ -149,6 +149,25 @@ Public Class CertTests
         Assert.Equal({"dt영문발병일=" & written, "dt영문발행일=11052021", "dt영문생년월일=03121985", "dt영문진단일=11042021"}, OtherFields())
     End Sub
 
+    ' A date kept with hyphens (ilban_ymd 2013-01-22) is stored whole in cl_ymd.
+    <Fact>
+    Public Sub HyphenatedDateIsStoredWhole()
+        Prepare("01", "0101", "20211105", {"ilban", "ilban_chartnum", "ilban_num", "ilban_sujumin", "ilban_ymd=2013-01-22"})
+        Assert.Equal(Done, Run("chkIlban"))
+        Assert.Equal("20130122", Db.Scalar("SELECT cl_ymd FROM certificatelist"))
+    End Sub
+
+    ' 장기요양소견서 of the old layout converts whole when one of its text columns holds NULL.
+    <Fact>
+    Public Sub JgSogoenOldLayoutTakesNullText()
+        Prepare("28", "0205", "20230111", {"jgsogoen", "jg_chart", "jg_num", "jg_jumin", "jg_6_txt=소견"})
+        Layout("0205", "20230111", "tx_2_a_txt1", "ta_6_txt")
+        Db.Exec(Db.Clinic, "ALTER TABLE jgsogoen MODIFY jg_2_a_txt1 TEXT NULL")
+        Db.Exec(Db.Clinic, "UPDATE jgsogoen SET jg_2_a_txt1 = NULL")
+        Assert.Equal(Done, Run("chkJgSogoen"))
+        Assert.Equal({"ta_6_txt=소견", "tx_2_a_txt1="}, OtherFields())
+    End Sub
+
     ' 장기요양소견서: jg_version "20230301" takes the 20230927 layout, whose answers are jg_formtext's fields split by
     ' ChrW(2) (69 = 의사소견); each of MMSE, GDS and CDR (56-58) ticks its own box when given.
     <Fact>

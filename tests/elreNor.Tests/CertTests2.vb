@@ -219,6 +219,49 @@ Public Class CertTests2
         End Try
     End Sub
 
+    ' A query that fails does nothing and the run goes on to its end: here the server's attribute tables are away and
+    ' jinlist has no jl_dc, so no type (but 사망진단서 and 요양급여의뢰서, which let the error through) reads an entry.
+    <Fact>
+    Public Sub FailingQueriesLetTheRunGoOn()
+        PrepareSusul()
+        Db.Exec(Db.Clinic, "ALTER TABLE jinlist DROP COLUMN jl_dc")
+        Dim away = {"certificateattr", "certificateattrsitem"}
+        For Each t In away
+            Db.Exec(Db.Central, $"RENAME TABLE certification.{t} TO certification.{t}_away")
+        Next
+        Try
+            Dim boxes = ("chkIlban chkEngJindan chkSanghei chkByongsa chkJang chkHilban chkJangJindan chkGnroJindan chkSogoen chkBSogoen " &
+                         "chkJgSogoen chkHSogoen chkEye chkSigagSogoen chkSo chkIbWhakin chkJinWhakin chkTongWhakin chkSusul chkBorn chkEngBorn " &
+                         "chkJangsu chkSasan chkRequest chkUrClient chkIlsuOrder chkAdopt chkRecruit chkCovidsinsok chkCovidPCR").Split(" "c)
+            Assert.Equal(Done, CertTests.Run(boxes(0), boxes.Skip(1).ToArray()))
+        Finally
+            For Each t In away
+                Db.Exec(Db.Central, $"RENAME TABLE certification.{t}_away TO certification.{t}")
+            Next
+        End Try
+        Assert.Equal("0", Db.Scalar("SELECT COUNT(*) FROM certificatelist"))
+    End Sub
+
+    ' A lookup that fails gives nothing: 의료급여의뢰서 of a clinic without the insurer table (jh) still converts.
+    <Fact>
+    Public Sub FailingLookupGivesNothing()
+        CertTests.Prepare("29", "0502", "20211105", {"urclient", "ur_chartnum", "ur_num", "ur_jumin", "ur_bokiho=11111111"})
+        Assert.Equal(Done, CertTests.Run("chkUrClient"))
+        AssertConverted("0502", "20211105")
+    End Sub
+
+    ' A covid certificate whose record gives no sex (cc_sex '') keeps none of the certificate before it.
+    <Theory>
+    <InlineData("31", "0928", "20220809", "chkCovidsinsok")>
+    <InlineData("33", "0932", "20220808", "chkCovidPCR")>
+    Public Sub CovidWithoutSexTakesNone(gubun As String, form As String, version As String, box As String)
+        CertTests.Prepare(gubun, form, version, {"covidcertificate", "cc_chart", "cc_num", "cc_testsample", "cc_type=" & gubun, "cc_sex=M"})
+        Db.Insert(Db.Clinic, "jinlist", "jl_gubun", gubun, "jl_dc", "0", "jl_ymd", "20240105", "jl_num", "2023000001", "jl_saup", "01", "jl_chart", CertTests.Chart, "jl_meonheo", "12345")
+        Db.Insert(Db.Clinic, "covidcertificate", "cc_chart", CertTests.Chart, "cc_num", "2023000001", "cc_type", gubun)
+        Assert.Equal(Done, CertTests.Run(box))
+        Assert.Equal("2023000001=,2024000001=남", Db.Scalar("SELECT GROUP_CONCAT(cl_num, '=', cl_sex ORDER BY cl_num) FROM certificatelist"))
+    End Sub
+
     ' A covid certificate converted after another patient's certificate carries its own patient's resident number.
     <Fact>
     Public Sub CovidTakesItsOwnPatientsNumber()

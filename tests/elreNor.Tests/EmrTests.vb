@@ -193,6 +193,22 @@ Public Class EmrTests
         Next
     End Sub
 
+    ' A form never flagged (mrf_etc3 NULL) is converted; a form with no design or sheet after it keeps none of the
+    ' first form's fields or sheet.
+    <Fact>
+    Public Sub MrFormConvTakesUnflaggedFormsAndCarriesNothingOver()
+        Db.Reset()
+        Db.Table(Db.Emr, "mrform", "mrf_code", "mrf_xml TEXT NULL", "mrf_file LONGBLOB NULL", "mrf_etc3 VARCHAR(1) NULL")
+        Db.Insert(Db.Emr, "mrform", "mrf_code", Code, "mrf_xml", String.Format(FieldXml, Code), "mrf_file", SheetFile("이름"))
+        Db.Insert(Db.Emr, "mrform", "mrf_code", "0000000404")
+        Assert.Equal({Done}, Run("chkMRForm"))
+        Dim rows = Db.Rows(Db.Emr, "SELECT mrf_xml, mrf_file, mrf_etc3 FROM mrform ORDER BY mrf_code").Rows
+        AssertConvertedField(CStr(rows(0)("mrf_xml")), Code)
+        Assert.Equal({"2", "2"}, rows.Cast(Of DataRow).Select(Function(r) r("mrf_etc3").ToString()))
+        Assert.Null(Field(CStr(rows(1)("mrf_xml")), "0000000404"))
+        Assert.True(IsDBNull(rows(1)("mrf_file")))
+    End Sub
+
     Private Shared Sub IlbanForms()
         Db.Table(Db.Clinic, "ilbanform", "form_gubun", "form_etc1 VARCHAR(10) NULL", "form_indate", "form_code", "form_dup", "form_xml TEXT", "form_form LONGBLOB")
     End Sub
@@ -232,6 +248,33 @@ Public Class EmrTests
         Assert.Equal({Done}, Run("chkPiInfo"))
         Assert.Equal({"1", "1", "0"}, Db.Rows(Db.Clinic, "SELECT form_etc1 FROM ilbanform ORDER BY form_code").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
         Assert.Equal("홍길동", Field(Db.Scalar("SELECT form_xml FROM ilbanform WHERE form_code = '0000000103'"), "0000000103").GetAttribute("Value"))
+    End Sub
+
+    ' The sheet goes back with each empty cell that has a background image turned into an image cell (one without
+    ' stays); a form with no design and no sheet is converted too and keeps none of the form before it.
+    <Fact>
+    Public Sub PiInfoConvWritesImageCellsBackAndTakesFormsWithoutDesign()
+        Db.Reset()
+        IlbanForms()
+        Dim spread As New FpSpread()
+        spread.Sheets.Count = 1
+        spread.ActiveSheet.RowCount = 1
+        spread.ActiveSheet.ColumnCount = 2
+        spread.ActiveSheet.Cells(0, 0).CellType = New CellType.EmptyCellType()
+        spread.ActiveSheet.Cells(0, 1).CellType = New CellType.EmptyCellType With {.BackgroundImage = New FarPoint.Win.Picture With {.Image = New System.Drawing.Bitmap(2, 2)}}
+        Dim file = Path.Combine(Path.GetTempPath(), "emrtests.ss7")
+        spread.Save(file, False)
+        Db.Insert(Db.Clinic, "ilbanform", "form_gubun", "100", "form_indate", "20240102", "form_code", "0000000100", "form_dup", "1",
+                  "form_xml", String.Format(FieldXml, "0000000100"), "form_form", IO.File.ReadAllBytes(file))
+        Db.Insert(Db.Clinic, "ilbanform", "form_gubun", "100", "form_indate", "20240101", "form_code", "0000000101", "form_dup", "1")
+        Assert.Equal({Done}, Run("chkPiInfo"))
+        Dim rows = Db.Rows(Db.Clinic, "SELECT form_xml, form_form, form_etc1 FROM ilbanform ORDER BY form_code").Rows
+        IO.File.WriteAllBytes(file, CType(rows(0)("form_form"), Byte()))
+        spread.Open(file)
+        Assert.Equal({"EmptyCellType", "ImageCellType"}, {0, 1}.Select(Function(c) spread.ActiveSheet.Cells(0, c).CellType.ToString()))
+        Assert.Equal({"1", "1"}, rows.Cast(Of DataRow).Select(Function(r) r("form_etc1").ToString()))
+        Assert.Null(Field(CStr(rows(1)("form_xml")), "0000000101"))
+        Assert.True(IsDBNull(rows(1)("form_form")))
     End Sub
 
     <Fact>
