@@ -617,8 +617,8 @@ Module modConv
         Try
             server = "SERVER=" & IniFile_Read(Application.StartupPath & "\eSetup.ini", "Server", "Address") & ";"
             server = server & "PORT=3108;"
-            server = server & "UID=root;"
-            server = server & "PWD=<db-password>;"
+            server = server & "UID=" & IniFile_Read(Application.StartupPath & "\eSetup.ini", "Server", "User") & ";"
+            server = server & "PWD=" & IniFile_Read(Application.StartupPath & "\eSetup.ini", "Server", "Password") & ";"
             server = server & "DATABASE=certification;"
             ' Lets SQL use @name session variables; without it Connector/NET treats them as
             ' undefined command parameters and throws.
