@@ -1,7 +1,7 @@
 Imports System.Diagnostics
 Imports System.IO
 
-' The 제증명 tab, second half: the certificate types of frmConv.19-30, FrmConv.26 and frmConv.37 (one entry of a
+' The 제증명 tab, second half: the certificate types from SusulConv to yyrequestConv, and RecruitConv (one entry of a
 ' type, ticked alone, through 변환), then the rules ConvStart/ConvCheck/CertificateConv and the shared helpers rest on.
 Public Class CertTests2
     Private Shared ReadOnly Done As String() = {"변환이 완료되었습니다.", "변환이 모두 완료되었습니다."}

@@ -1,4 +1,0 @@
-Partial Class frmConv
-    Inherits DevComponents.DotNetBar.OfficeForm
-
-End Class
