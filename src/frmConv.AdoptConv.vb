@@ -70,8 +70,6 @@ Partial Public Class frmConv
             End If
         Next
 
-        Dim clList As New List(Of String)
-
         gCnt = RdsRec.Rows.Count
 
         For Each rx As DataRow In RdsRec.Rows

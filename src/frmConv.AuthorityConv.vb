@@ -102,8 +102,8 @@ Partial Public Class frmConv
         Dim SqlStr As String = ""
         Dim oldProCode As String = ""
 
-        Dim xxxAuth As userAuthRecord
-        xxxAuth = New userAuthRecord
+        Dim authRec As userAuthRecord
+        authRec = New userAuthRecord
 
         Bar.Text = ""
 
@@ -124,36 +124,36 @@ Partial Public Class frmConv
         For Each rw As DataRow In rs.Rows
             Bar.PerformStep()
 
-            xxxAuth = uaReadFromRs(rw)
+            authRec = uaReadFromRs(rw)
 
-            xxxAuth.ProMyung = Trim(rw.Item("auth_pro") & "")
+            authRec.ProMyung = Trim(rw.Item("auth_pro") & "")
             ' This program name is renamed before the code lookup, so the new row is stored under
             ' the renamed program.
-            If xxxAuth.ProMyung = "처방전내용등록" Then
-                xxxAuth.ProMyung = "의사등록"
+            If authRec.ProMyung = "처방전내용등록" Then
+                authRec.ProMyung = "의사등록"
             End If
 
-            xxxAuth.ProCode = ProgramCodeSeek(xxxAuth.ProMyung)
+            authRec.ProCode = ProgramCodeSeek(authRec.ProMyung)
 
             SqlStr = " REPLACE INTO authnew "
             SqlStr += " ( auth_index, auth_user, auth_procode, auth_promyung, auth_proseq, auth_auth, auth_select, auth_insert, auth_update, auth_delete, auth_print, "
             SqlStr += "  auth_etc1, auth_etc2, auth_etc3 ) "
             SqlStr += " VALUES ( "
-            SqlStr += " '" & SqlText(xxxAuth.Index) & "', '" & SqlText(xxxAuth.User) & "', '" & SqlText(xxxAuth.ProCode) & "', '" & SqlText(xxxAuth.ProMyung) & "', " & xxxAuth.ProSeq & ", '" & SqlText(xxxAuth.Auth) & "', '" & SqlText(xxxAuth.Search) & "', '" & SqlText(xxxAuth.Insert) & "', "
-            SqlStr += " '" & SqlText(xxxAuth.Update) & "', '" & SqlText(xxxAuth.Delete) & "', '" & SqlText(xxxAuth.Printed) & "', '" & SqlText(xxxAuth.Etc1) & "', '" & SqlText(xxxAuth.Etc2) & "', '" & SqlText(xxxAuth.Etc3) & "' ) "
+            SqlStr += " '" & SqlText(authRec.Index) & "', '" & SqlText(authRec.User) & "', '" & SqlText(authRec.ProCode) & "', '" & SqlText(authRec.ProMyung) & "', " & authRec.ProSeq & ", '" & SqlText(authRec.Auth) & "', '" & SqlText(authRec.Search) & "', '" & SqlText(authRec.Insert) & "', "
+            SqlStr += " '" & SqlText(authRec.Update) & "', '" & SqlText(authRec.Delete) & "', '" & SqlText(authRec.Printed) & "', '" & SqlText(authRec.Etc1) & "', '" & SqlText(authRec.Etc2) & "', '" & SqlText(authRec.Etc3) & "' ) "
 
             My_EXECUTE(myCon, SqlStr, WSREC.DBDir)
 
             ' A grant on this program is copied, with the same flags, to a second program row
             ' under its own code.
-            If xxxAuth.ProMyung = "검색" Then
+            If authRec.ProMyung = "검색" Then
                 oldProCode = ProgramCodeSeek("청구업무")
                 SqlStr = " REPLACE INTO authnew "
                 SqlStr += " ( auth_index, auth_user, auth_procode, auth_promyung, auth_proseq, auth_auth, auth_select, auth_insert, auth_update, auth_delete, auth_print, "
                 SqlStr += "  auth_etc1, auth_etc2, auth_etc3 ) "
                 SqlStr += " VALUES ( "
-                SqlStr += " '" & SqlText(xxxAuth.Index) & "', '" & SqlText(xxxAuth.User) & "', '" & SqlText(oldProCode) & "', '청구업무', " & xxxAuth.ProSeq & ", '" & SqlText(xxxAuth.Auth) & "', '" & SqlText(xxxAuth.Search) & "', '" & SqlText(xxxAuth.Insert) & "', "
-                SqlStr += " '" & SqlText(xxxAuth.Update) & "', '" & SqlText(xxxAuth.Delete) & "', '" & SqlText(xxxAuth.Printed) & "', '" & SqlText(xxxAuth.Etc1) & "', '" & SqlText(xxxAuth.Etc2) & "', '" & SqlText(xxxAuth.Etc3) & "' ) "
+                SqlStr += " '" & SqlText(authRec.Index) & "', '" & SqlText(authRec.User) & "', '" & SqlText(oldProCode) & "', '청구업무', " & authRec.ProSeq & ", '" & SqlText(authRec.Auth) & "', '" & SqlText(authRec.Search) & "', '" & SqlText(authRec.Insert) & "', "
+                SqlStr += " '" & SqlText(authRec.Update) & "', '" & SqlText(authRec.Delete) & "', '" & SqlText(authRec.Printed) & "', '" & SqlText(authRec.Etc1) & "', '" & SqlText(authRec.Etc2) & "', '" & SqlText(authRec.Etc3) & "' ) "
                 My_EXECUTE(myCon, SqlStr, WSREC.DBDir)
             End If
 
@@ -260,69 +260,69 @@ Partial Public Class frmConv
 
     Private Function uaReadFromRs(ByVal dR As DataRow) As userAuthRecord
 
-        Dim XyZ As userAuthRecord
-        XyZ = New userAuthRecord
+        Dim authRec As userAuthRecord
+        authRec = New userAuthRecord
 
-        uaRecordClear(XyZ)
+        uaRecordClear(authRec)
 
-        XyZ.Index = Trim(dR("auth_index") & "")
-        XyZ.User = Trim(dR("auth_user") & "")
-        XyZ.ProCode = ""
-        XyZ.ProMyung = Trim(dR("auth_pro") & "")
+        authRec.Index = Trim(dR("auth_index") & "")
+        authRec.User = Trim(dR("auth_user") & "")
+        authRec.ProCode = ""
+        authRec.ProMyung = Trim(dR("auth_pro") & "")
         ' ProSeq is always 0 here. The authnew rows therefore get auth_proseq 0.
-        XyZ.ProSeq = 0
-        XyZ.Auth = Trim(dR("auth_auth") & "")
+        authRec.ProSeq = 0
+        authRec.Auth = Trim(dR("auth_auth") & "")
         ' Auth accepts "YES" in any case or "1". The other flags below count as granted only for
         ' an exact "1". Everything else becomes "0".
-        If UCase(XyZ.Auth) = "YES" Or Trim(XyZ.Auth) = "1" Then
-            XyZ.Auth = "1"
+        If UCase(authRec.Auth) = "YES" Or Trim(authRec.Auth) = "1" Then
+            authRec.Auth = "1"
         Else
-            XyZ.Auth = "0"
+            authRec.Auth = "0"
         End If
 
-        XyZ.Search = Trim(dR("auth_select") & "")
-        If Trim(XyZ.Search) <> "1" Then
-            XyZ.Search = "0"
+        authRec.Search = Trim(dR("auth_select") & "")
+        If Trim(authRec.Search) <> "1" Then
+            authRec.Search = "0"
         End If
 
-        XyZ.Insert = Trim(dR("auth_insert") & "")
-        If Trim(XyZ.Insert) <> "1" Then
-            XyZ.Insert = "0"
+        authRec.Insert = Trim(dR("auth_insert") & "")
+        If Trim(authRec.Insert) <> "1" Then
+            authRec.Insert = "0"
         End If
 
-        XyZ.Update = Trim(dR("auth_update") & "")
-        If Trim(XyZ.Update) <> "1" Then
-            XyZ.Update = "0"
+        authRec.Update = Trim(dR("auth_update") & "")
+        If Trim(authRec.Update) <> "1" Then
+            authRec.Update = "0"
         End If
 
-        XyZ.Delete = Trim(dR("auth_delete") & "")
-        If Trim(XyZ.Delete) <> "1" Then
-            XyZ.Delete = "0"
+        authRec.Delete = Trim(dR("auth_delete") & "")
+        If Trim(authRec.Delete) <> "1" Then
+            authRec.Delete = "0"
         End If
 
-        XyZ.Printed = Trim(dR("auth_print") & "")
-        If Trim(XyZ.Printed) <> "1" Then
-            XyZ.Printed = "0"
+        authRec.Printed = Trim(dR("auth_print") & "")
+        If Trim(authRec.Printed) <> "1" Then
+            authRec.Printed = "0"
         End If
 
-        XyZ.InUser = ""
-        XyZ.Etc1 = Trim(dR("auth_etc1") & "")
-        XyZ.Etc2 = Trim(dR("auth_etc2") & "")
-        XyZ.Etc3 = Trim(dR("auth_etc3") & "")
+        authRec.InUser = ""
+        authRec.Etc1 = Trim(dR("auth_etc1") & "")
+        authRec.Etc2 = Trim(dR("auth_etc2") & "")
+        authRec.Etc3 = Trim(dR("auth_etc3") & "")
 
-        XyZ.proAuth(0) = ""
-        XyZ.proAuth(1) = XyZ.Auth
-        XyZ.proAuth(2) = XyZ.Search
-        XyZ.proAuth(3) = XyZ.Insert
-        XyZ.proAuth(4) = XyZ.Update
-        XyZ.proAuth(5) = XyZ.Delete
-        XyZ.proAuth(6) = XyZ.Printed
+        authRec.proAuth(0) = ""
+        authRec.proAuth(1) = authRec.Auth
+        authRec.proAuth(2) = authRec.Search
+        authRec.proAuth(3) = authRec.Insert
+        authRec.proAuth(4) = authRec.Update
+        authRec.proAuth(5) = authRec.Delete
+        authRec.proAuth(6) = authRec.Printed
 
         ' proAuth(0) is "", so the join is just the six flags. For example, 1,1,0,0,0,1 gives
         ' "110001".
-        XyZ.oldAuth = Join(XyZ.proAuth, "")
+        authRec.oldAuth = Join(authRec.proAuth, "")
 
-        Return XyZ
+        Return authRec
 
     End Function
 
@@ -363,8 +363,8 @@ Partial Public Class frmConv
         ' The viewer is loaded by reflection and called late-bound. Nothing happens when the file
         ' is absent.
         If File.Exists(filePath) Then
-            Dim UserControl As Object = DllReflection("cspEMRNewViewer.dll", "clsEMRNewViewer")
-            sprForm.Sheets(0) = UserControl.axSpreadConvert(filePath)
+            Dim viewer As Object = DllReflection("cspEMRNewViewer.dll", "clsEMRNewViewer")
+            sprForm.Sheets(0) = viewer.axSpreadConvert(filePath)
         End If
     End Sub
 
@@ -405,7 +405,6 @@ Partial Public Class frmConv
                     blob.Reader = MyReader(myCon, xSql, "emr")
 
                     If blob.Reader.HasRows Then
-                        Dim byter As Func(Of String, Byte()) = AddressOf blob.ReadBlob
                         Dim paramByte As New List(Of Tuple(Of String, Byte(), Byte()))
 
                         While blob.Reader.Read
@@ -418,7 +417,7 @@ Partial Public Class frmConv
                             If Not IsDBNull(blob.Reader("emrf_image")) Then
                                 compressedImage = CompressByte(TryCast(blob.Reader("emrf_image"), Byte()))
                             End If
-                            compressedFile = byter("emrf_file")
+                            compressedFile = blob.ReadBlob("emrf_file")
                             xSql = $"UPDATE {mrfTable} SET 
                                       emrf_image = ?1,
                                       emrf_file = ?2

@@ -15,21 +15,21 @@ Partial Public Class frmConv
         Dim dtList As DataTable = Nothing
 
         Dim Sql1 As String = ""
-        Dim dr1 As DataTable = Nothing
+        Dim dt1 As DataTable = Nothing
 
         Dim DataCount As Integer
 
         Dim KK As Integer = 0
-        Dim Val1 As String = ""
-        Dim Val2 As String = ""
+        Dim sYmd As String = ""
+        Dim eYmd As String = ""
 
         ' The date bounds are read only when the term filter is checked; otherwise both stay empty
         ' and are unused.
         If chkTerm.CheckState = System.Windows.Forms.CheckState.Checked Then
             ' Hyphens are removed so the bounds compare against jl_ymd in digit-only form, e.g.
             ' "2021-11-05" becomes "20211105".
-            Val1 = Replace(StartDate.Text, "-", "")
-            Val2 = Replace(EndDate.Text, "-", "")
+            sYmd = Replace(StartDate.Text, "-", "")
+            eYmd = Replace(EndDate.Text, "-", "")
         End If
 
         Try
@@ -42,7 +42,7 @@ Partial Public Class frmConv
             If chkTerm.CheckState = System.Windows.Forms.CheckState.Checked Then
                 ' Both BETWEEN bounds are inclusive. The values are escaped because they are
                 ' concatenated into the SQL text.
-                Sql = Sql & " AND jl_ymd between '" & MySqlHelper.EscapeString(Val1) & "' AND '" & MySqlHelper.EscapeString(Val2) & "' "
+                Sql = Sql & " AND jl_ymd between '" & MySqlHelper.EscapeString(sYmd) & "' AND '" & MySqlHelper.EscapeString(eYmd) & "' "
             End If
 
             ' Rows are processed from the highest jl_num down.
@@ -101,7 +101,7 @@ Partial Public Class frmConv
                 Sql1 = " SELECT *, " & Decryptsql("born_motherjumin", "Jumin") & "  FROM born"
                 Sql1 = Sql1 & " INNER JOIN wj ON born_chartnum = wj_chart "
                 Sql1 = Sql1 & " WHERE born_num = '" & MySqlHelper.EscapeString(clR.Num) & "' "
-                dr1 = My_SELECT(myCon, Sql1, WSREC.DBDir)
+                dt1 = My_SELECT(myCon, Sql1, WSREC.DBDir)
             Catch ex As Exception
                 Call ErrLog("csp제증명Conv", "Frm제증명Conv.BornConv()", Sql1, True)
                 ' A failed detail query is logged and only this record is skipped; the loop
@@ -110,10 +110,10 @@ Partial Public Class frmConv
             End Try
 
             ' A list row without a matching born/wj row produces no certificate.
-            If dr1.Rows.Count = 0 Then GoTo BornConvNext
+            If dt1.Rows.Count = 0 Then GoTo BornConvNext
 
             ' If the join returns several rows, only the first is used.
-            Dim dr As DataRow = dr1.Rows(0)
+            Dim dr As DataRow = dt1.Rows(0)
 
             clR.Yuhyung = Trim(dr("born_yuhyung") & "")
             clR.Jumin = DecryptValue(Trim(dr("jumin") & ""), WSREC.Setup237)
@@ -376,7 +376,7 @@ BornConvNext:
         Call JindanListConv("10")
 
         dtList = Nothing
-        dr1 = Nothing
+        dt1 = Nothing
 
         Return True
     End Function

@@ -49,7 +49,7 @@ Partial Public Class frmConv
             claR.Value = Value
 
             If AttrCode = "ta상병코드" Then
-                Value = Value.TrimEnd(Chr(13), Chr(10))
+                Value = Value.TrimEnd(ControlChars.Cr, ControlChars.Lf)
             End If
 
             'SeQ 산출
@@ -112,7 +112,7 @@ Partial Public Class frmConv
                 claR.Value = Value
 
                 If AttrCode = "ta상병코드" Then
-                    Value = Value.TrimEnd(Chr(13), Chr(10))
+                    Value = Value.TrimEnd(ControlChars.Cr, ControlChars.Lf)
                 End If
 
                 'SeQ 산출

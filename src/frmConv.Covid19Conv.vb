@@ -49,8 +49,6 @@ Partial Public Class frmConv
                 FormAttrDownLoad(clR.Form, clR.Version)
             End If
 
-            Dim DaeSang As New List(Of String)
-
             DtCnt = Dt.Rows.Count
             For Each Row As DataRow In Dt.Rows
                 Application.DoEvents()
@@ -188,8 +186,6 @@ Partial Public Class frmConv
             If FormDownLoad(clR.Form, clR.Version) Then
                 FormAttrDownLoad(clR.Form, clR.Version)
             End If
-
-            Dim DaeSang As New List(Of String)
 
             DtCnt = Dt.Rows.Count
             For Each Row As DataRow In Dt.Rows

@@ -14,7 +14,7 @@ Partial Public Class frmConv
         Dim sSql1 As String = ""
         Dim dt2 As DataTable = Nothing
         Dim EngBornCount As Integer
-        Dim SayuBarCount = 0
+        Dim BarCount = 0
         Dim TermSymd As String = ""
         Dim TermEymd As String = ""
 
@@ -49,9 +49,8 @@ Partial Public Class frmConv
         clR.Form = "0402"
         clR.Version = "20211105"
         clR.Formname = "영문출생증명서"
-        Dim sTbname As String = "engborn"
 
-        If Not TableExist(myCon, "", WSREC.DBDir, sTbname, False) Then
+        If Not TableExist(myCon, "", WSREC.DBDir, "engborn", False) Then
             Return False
         End If
 
@@ -65,11 +64,11 @@ Partial Public Class frmConv
         For Each dr1 As DataRow In dt1.Rows
             ' Lets the window repaint the progress bar during a long loop.
             Application.DoEvents()
-            SayuBarCount = SayuBarCount + 1
-            Bar.Text = "영문출생증명서 ( " & SayuBarCount & " / " & EngBornCount & " ) " & Trim(dr1("jl_num") & "") & " " & Trim(dr1("jl_chart") & "") & " " & Trim(dr1("jl_suname") & "")
+            BarCount = BarCount + 1
+            Bar.Text = "영문출생증명서 ( " & BarCount & " / " & EngBornCount & " ) " & Trim(dr1("jl_num") & "") & " " & Trim(dr1("jl_chart") & "") & " " & Trim(dr1("jl_suname") & "")
             ' Example: row 3 of 8 gives 37.5, which Math.Round makes 38; the last row always gives
             ' 100.
-            Bar.Value = Math.Round((SayuBarCount / EngBornCount) * 100)
+            Bar.Value = Math.Round((BarCount / EngBornCount) * 100)
 
             clR.Saup = Trim(dr1("jl_saup") & "")
             clR.Num = Trim(dr1("jl_num") & "")

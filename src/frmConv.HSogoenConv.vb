@@ -32,7 +32,7 @@ Partial Public Class frmConv
         Dim SQLResults As DataTable = Nothing
 
         Dim sql1 As String = ""
-        Dim SQLResults122 As DataTable = Nothing
+        Dim SogoenResults As DataTable = Nothing
 
 
         Dim Max1 As Integer
@@ -40,9 +40,8 @@ Partial Public Class frmConv
 
         Dim tmpSymd As String = ""
         Dim tmpEymd As String = ""
-        ' A CheckState of 1 is Checked. The dates become yyyymmdd text so that the inclusive
-        ' BETWEEN compares them against jl_ymd.
-        If chkTerm.CheckState = 1 Then
+        ' The dates become yyyymmdd text so that the inclusive BETWEEN compares them against jl_ymd.
+        If chkTerm.CheckState = CheckState.Checked Then
             tmpSymd = Replace(StartDate.Text, "-", "")
             tmpEymd = Replace(EndDate.Text, "-", "")
         End If
@@ -53,7 +52,7 @@ Partial Public Class frmConv
             ' Gubun 26 must match the sogoen query and the JindanListConv("26") call below.
             sql = sql & " WHERE jl_gubun = '" & "26" & "' "
             sql = sql & " AND jl_dc <> '" & "1" & "' "
-            If chkTerm.CheckState = 1 Then
+            If chkTerm.CheckState = CheckState.Checked Then
                 sql = sql & " AND jl_ymd between '" & tmpSymd & "' AND '" & tmpEymd & "' "
             End If
 
@@ -117,7 +116,7 @@ Partial Public Class frmConv
                     sql = sql & " WHERE so_gubun = '" & "26" & "' "
                     sql = sql & " AND so_num = '" & .Num & "' "
 
-                    SQLResults122 = My_SELECT(myCon, sql, WSREC.DBDir)
+                    SogoenResults = My_SELECT(myCon, sql, WSREC.DBDir)
 
                 Catch ex As Exception
                     ErrLog("csp제증명Conv", "Frm제증명Conv.HSogoenConv()", sql, True)
@@ -127,13 +126,13 @@ Partial Public Class frmConv
 
                 ' The INNER JOIN drops sogoen rows without a wj patient, so those records are
                 ' skipped.
-                If SQLResults122.Rows.Count <> 0 Then
+                If SogoenResults.Rows.Count <> 0 Then
                     ' Only the first matching row is used.
-                    Dim dbRow122 As DataRow = SQLResults122.Rows(0)
+                    Dim SogoenRow As DataRow = SogoenResults.Rows(0)
 
                     '주민번호
-                    .Jumin = DecryptValue(Trim(dbRow122("jumin") & ""), WSREC.Setup237)
-                    .Birth = Trim(dbRow122("wj_birthday") & "")
+                    .Jumin = DecryptValue(Trim(SogoenRow("jumin") & ""), WSREC.Setup237)
+                    .Birth = Trim(SogoenRow("wj_birthday") & "")
                     ' Birth is stored as yyyymmdd digits, so 19800115 is formatted to "1980-01-15"
                     ' for the check; a value that is not a real date is blanked.
                     If IsDate(Format(Val(.Birth), "0000-00-00")) = False Then
@@ -153,10 +152,10 @@ Partial Public Class frmConv
                             .Sex = "여"
                     End Select
 
-                    .Tel = Trim(dbRow122("so_sutel") & "")
-                    .Post = Trim(dbRow122("so_supost") & "")
-                    .Juso = Trim(dbRow122("so_subunji") & "")
-                    .DoctorName = Trim(dbRow122("so_doctorname") & "")                         '주치의성명
+                    .Tel = Trim(SogoenRow("so_sutel") & "")
+                    .Post = Trim(SogoenRow("so_supost") & "")
+                    .Juso = Trim(SogoenRow("so_subunji") & "")
+                    .DoctorName = Trim(SogoenRow("so_doctorname") & "")                         '주치의성명
 
                     '병원정보
                     .Yoyangkiho = HosInfoSeek(.Saup, "001")                                     '요양기관번호
@@ -198,13 +197,13 @@ Partial Public Class frmConv
                             Call CLADataConv("tx주소AREA", .Juso, "")
                             Call CLADataConv("tx전화번호", .Tel, "")
 
-                            Call CLADataConv("dt진료기간", Trim(dbRow122("so_fromymd") & ""), "")
-                            Call CLADataConv("dt진료기간1", Trim(dbRow122("so_toymd") & ""), "")
+                            Call CLADataConv("dt진료기간", Trim(SogoenRow("so_fromymd") & ""), "")
+                            Call CLADataConv("dt진료기간1", Trim(SogoenRow("so_toymd") & ""), "")
 
                             Dim Fromymd As String
                             Dim toymd As String
-                            Fromymd = Trim(dbRow122("so_fromymd") & "")
-                            toymd = Trim(dbRow122("so_toymd") & "")
+                            Fromymd = Trim(SogoenRow("so_fromymd") & "")
+                            toymd = Trim(SogoenRow("so_toymd") & "")
                             If Is_Date(Fromymd) And Is_Date(toymd) Then
                                 ' The day count includes both ends: 20240101 to 20240103 gives
                                 ' DateDiff 2 + 1 = 3.
@@ -218,29 +217,29 @@ Partial Public Class frmConv
 
                             ' A so_check of 0 marks option 000, and 1 marks option 001; any other
                             ' value leaves both options unset.
-                            If Trim(dbRow122("so_check") & "") = "0" Then
+                            If Trim(SogoenRow("so_check") & "") = "0" Then
                                 Call CLADataConv("co상병", "1", "000")
                                 Call CLADataConv("co상병", "0", "001")
-                            ElseIf Trim(dbRow122("so_check") & "") = "1" Then
+                            ElseIf Trim(SogoenRow("so_check") & "") = "1" Then
                                 Call CLADataConv("co상병", "0", "000")
                                 Call CLADataConv("co상병", "1", "001")
                             End If
 
-                            Call CLADataConv("ta상병명칭", Trim(dbRow122("so_byongname") & ""), "")
+                            Call CLADataConv("ta상병명칭", Trim(SogoenRow("so_byongname") & ""), "")
                             ' All ten slots are joined even when empty, so each code stays on the
                             ' line matching its slot number.
                             Call CLADataConv("ta상병코드",
-                                             Trim(dbRow122("so_code1") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code2") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code3") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code4") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code5") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code6") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code7") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code8") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code9") & "") & vbCrLf &
-                                             Trim(dbRow122("so_code10") & ""), "")
-                            Call CLADataConv("ta의사소견", Trim(dbRow122("so_views") & ""), "")
+                                             Trim(SogoenRow("so_code1") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code2") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code3") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code4") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code5") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code6") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code7") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code8") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code9") & "") & vbCrLf &
+                                             Trim(SogoenRow("so_code10") & ""), "")
+                            Call CLADataConv("ta의사소견", Trim(SogoenRow("so_views") & ""), "")
                             Call CLADataConv("dt발행일", .Balhang, "")
                             Call CLADataConv("lb병원명칭", .HosName, "")
                             Call CLADataConv("ta병원주소", .HosJuso, "")
@@ -272,7 +271,7 @@ Partial Public Class frmConv
         End With
 
         SQLResults = Nothing
-        SQLResults122 = Nothing
+        SogoenResults = Nothing
         Return True
 
 

@@ -18,7 +18,7 @@ Partial Public Class frmConv
         Dim Rs As DataTable = Nothing
         Dim tSql As String = ""
         Dim tRs As DataTable = Nothing
-        Dim [each] As System.Data.DataRow
+        Dim listRow As System.Data.DataRow
 
         Dim nTotalCount As Integer
         Dim nCurrentCount As Integer = 0
@@ -69,24 +69,24 @@ Partial Public Class frmConv
         End If
 
         nTotalCount = Rs.Rows.Count
-        For Each [each] In Rs.Rows
+        For Each listRow In Rs.Rows
             ' Lets the form repaint, so the bar and its text update during the loop.
             Application.DoEvents()
 
             nCurrentCount = nCurrentCount + 1
-            Bar.Text = "건강진단서 ( " & nCurrentCount & " / " & nTotalCount & " ) " & Trim([each]("jl_num") & "") & " " & Trim([each]("jl_chart") & "") & " " & Trim([each]("jl_suname") & "")
+            Bar.Text = "건강진단서 ( " & nCurrentCount & " / " & nTotalCount & " ) " & Trim(listRow("jl_num") & "") & " " & Trim(listRow("jl_chart") & "") & " " & Trim(listRow("jl_suname") & "")
             ' Example: row 3 of 8 gives 37.5, which CLng rounds to 38. The last row always gives
             ' 100.
             Bar.Value = CLng((nCurrentCount / nTotalCount) * 100)
 
-            clR.Saup = Trim([each]("jl_saup") & "")
-            clR.Num = Trim([each]("jl_num") & "")
-            clR.Chart = Trim([each]("jl_chart") & "")
-            clR.Suname = Trim([each]("jl_suname") & "")
-            clR.Balhang = Trim([each]("jl_ymd") & "")
-            clR.Jinchal = Trim([each]("jl_jinchal") & "")
-            clR.Meonheo = Trim([each]("jl_meonheo") & "")
-            clR.UserName = Trim([each]("jl_inuser") & "")
+            clR.Saup = Trim(listRow("jl_saup") & "")
+            clR.Num = Trim(listRow("jl_num") & "")
+            clR.Chart = Trim(listRow("jl_chart") & "")
+            clR.Suname = Trim(listRow("jl_suname") & "")
+            clR.Balhang = Trim(listRow("jl_ymd") & "")
+            clR.Jinchal = Trim(listRow("jl_jinchal") & "")
+            clR.Meonheo = Trim(listRow("jl_meonheo") & "")
+            clR.UserName = Trim(listRow("jl_inuser") & "")
 
             Try
                 tSql = " SELECT *, " & modCommon.Decryptsql("hilban_sujumin", "Jumin") & " FROM hilban"

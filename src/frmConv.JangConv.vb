@@ -17,7 +17,7 @@ Partial Public Class frmConv
 
         Dim nCount As Integer
         Dim nPno As Integer = 0
-        Dim sTagName As String = ""
+        Dim Sex As String = ""
 
         Dim sSymd As String = ""
         Dim sEymd As String = ""
@@ -106,10 +106,10 @@ Partial Public Class frmConv
                 If IsDate(Format(Val(clR.Birth), "0000-00-00")) = False Then clR.Birth = ""
                 ' Only the first three characters of the result are used as the age.
                 clR.Age = Val(Strings.Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
-                sTagName = Mid(clR.Jumin, 7, 1)
+                Sex = Mid(clR.Jumin, 7, 1)
                 ' The 7th character of Jumin decides the sex. An odd digit gives 남. Anything else,
                 ' including a blank or short value, gives 여.
-                If sTagName = "1" Or sTagName = "3" Or sTagName = "5" Or sTagName = "7" Or sTagName = "9" Then
+                If Sex = "1" Or Sex = "3" Or Sex = "5" Or Sex = "7" Or Sex = "9" Then
                     clR.Sex = "남"
                 Else
                     clR.Sex = "여"

@@ -172,24 +172,21 @@ Partial Public Class frmConv
                     CLADataConv("tx주소AREA", clR.Juso, "")
 
                     CLADataConv("tx전화번호", clR.Tel, "")
-                    Dim tempYuhyung As String = ConcatenateValues(
+                    CLADataConv("tx장애유형", ConcatenateValues(
                         Trim(drow1("jjd_yuhyung1") & ""),
                         Trim(drow1("jjd_yuhyung2") & ""),
                         Trim(drow1("jjd_yuhyung3") & "")
-                    )
-                    CLADataConv("tx장애유형", tempYuhyung, "")
-                    Dim tempNeyong As String = ConcatenateValues(
+                    ), "")
+                    CLADataConv("ta상병명칭", ConcatenateValues(
                         Trim(drow1("jjd_neyong1") & ""),
                         Trim(drow1("jjd_neyong2") & ""),
                         Trim(drow1("jjd_neyong3") & "")
-                    )
-                    CLADataConv("ta상병명칭", tempNeyong, "")
-                    Dim tempWonin As String = ConcatenateValues(
+                    ), "")
+                    CLADataConv("tx장애원인", ConcatenateValues(
                         Trim(drow1("jjd_wonin") & ""),
                         Trim(drow1("jjd_wonin2") & ""),
                         Trim(drow1("jjd_wonin3") & "")
-                    )
-                    CLADataConv("tx장애원인", tempWonin, "")
+                    ), "")
 
                     ' The year, month and day fields are filled only when jjd_start splits
                     ' successfully. Otherwise they are left unset.

@@ -5,8 +5,8 @@ Partial Public Class frmConv
 
     Private Function JinWhakinConv() As Boolean
         Dim SQL As String = ""
-        Dim wjRecord As DataRow
-        Dim wjTable As DataTable = Nothing
+        Dim jlRecord As DataRow
+        Dim jlTable As DataTable = Nothing
 
         Dim SQL02 As String = ""
         Dim JinWhakinTable As DataTable = Nothing
@@ -39,15 +39,15 @@ Partial Public Class frmConv
 
             SQL = SQL & " ORDER BY jl_num DESC "
 
-            wjTable = My_SELECT(myCon, SQL, WSREC.DBDir)
+            jlTable = My_SELECT(myCon, SQL, WSREC.DBDir)
 
         Catch ex As Exception
             ErrLog("csp제증명Conv", "Frm제증명Conv.JinWhakinConv()", SQL, True)
         End Try
 
         ' No matching rows means nothing is converted and the caller gets False.
-        If wjTable Is Nothing OrElse wjTable.Rows.Count = 0 Then
-            wjTable = Nothing
+        If jlTable Is Nothing OrElse jlTable.Rows.Count = 0 Then
+            jlTable = Nothing
             Return False
         End If
 
@@ -67,26 +67,26 @@ Partial Public Class frmConv
             FormAttrDownLoad(clR.Form, clR.Version)
         End If
 
-        i = wjTable.Rows.Count
+        i = jlTable.Rows.Count
 
-        For Each wjRecord In wjTable.Rows
+        For Each jlRecord In jlTable.Rows
 
             ' Lets the form repaint the progress bar and label while the loop runs.
             Application.DoEvents()
             iR = iR + 1
-            Bar.Text = "진료확인서 ( " & iR & " / " & i & " ) " & Trim(wjRecord("jl_num") & "") & " " & Trim(wjRecord("jl_chart") & "") & " " & Trim(wjRecord("jl_suname") & "")
+            Bar.Text = "진료확인서 ( " & iR & " / " & i & " ) " & Trim(jlRecord("jl_num") & "") & " " & Trim(jlRecord("jl_chart") & "") & " " & Trim(jlRecord("jl_suname") & "")
             ' Percent done, rounded by CLng, e.g. record 3 of 8 gives 37.5, shown as 38.
             Bar.Value = CLng(iR / i * 100)
 
             ' Appending "" turns a DBNull column into an empty string before Trim.
-            clR.Saup = Trim(wjRecord("jl_saup") & "")
-            clR.Num = Trim(wjRecord("jl_num") & "")
-            clR.Chart = Trim(wjRecord("jl_chart") & "")
-            clR.Suname = Trim(wjRecord("jl_suname") & "")
-            clR.Balhang = Trim(wjRecord("jl_ymd") & "")
-            clR.Jinchal = Trim(wjRecord("jl_jinchal") & "")
-            clR.Meonheo = Trim(wjRecord("jl_meonheo") & "")
-            clR.Username = Trim(wjRecord("jl_inuser") & "")
+            clR.Saup = Trim(jlRecord("jl_saup") & "")
+            clR.Num = Trim(jlRecord("jl_num") & "")
+            clR.Chart = Trim(jlRecord("jl_chart") & "")
+            clR.Suname = Trim(jlRecord("jl_suname") & "")
+            clR.Balhang = Trim(jlRecord("jl_ymd") & "")
+            clR.Jinchal = Trim(jlRecord("jl_jinchal") & "")
+            clR.Meonheo = Trim(jlRecord("jl_meonheo") & "")
+            clR.Username = Trim(jlRecord("jl_inuser") & "")
 
             Try
                 ' The query adds a decrypted resident-number column, which is read back below by
@@ -164,9 +164,7 @@ Partial Public Class frmConv
                 clR.KwamokName = ktMyungSeek("16" & clR.Kwamok)
 
                 ' Certificates that already exist are left alone and not rewritten.
-                Dim ExistCheck As Boolean = CertificateListExist(clR.Saup, clR.Form, clR.Num, Reconv, claR.clAuto, Addconv)
-
-                If ExistCheck = True Then
+                If CertificateListExist(clR.Saup, clR.Form, clR.Num, Reconv, claR.clAuto, Addconv) = True Then
 
                 Else
 
@@ -266,7 +264,7 @@ Partial Public Class frmConv
         JindanListConv("07")
 
 
-        wjTable = Nothing
+        jlTable = Nothing
         JinWhakinTable = Nothing
 
         Return True

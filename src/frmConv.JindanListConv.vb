@@ -16,10 +16,8 @@ Partial Public Class frmConv
         Dim MyData As DataTable = Nothing
         Dim CNT As Integer = 0
         Dim TotalCnt As Integer = 0
-        Dim BuildingName As String = ""
         With cerlR
-            Dim FormName As String
-            If TableExist(myCon, BuildingName, WSREC.DBDir, "jindanlist", False) = True Then
+            If TableExist(myCon, "", WSREC.DBDir, "jindanlist", False) = True Then
                 Try
                     strSQL = " SELECT * FROM jindanlist "
                     strSQL = strSQL & " WHERE jin_gubun = '" & MySqlHelper.EscapeString(Gubun & "") & "' "
@@ -39,8 +37,7 @@ Partial Public Class frmConv
                 For Each rw As DataRow In MyData.Rows
                     ' The query filters on Gubun, so every row in this loop gets the same form
                     ' code.
-                    FormName = Gubun
-                    Select Case FormName
+                    Select Case Gubun
                         Case "01", "02"
                             cerlR.Form = "0101"
                         Case "19"
@@ -184,8 +181,7 @@ Partial Public Class frmConv
         Dim MyData As DataTable = Nothing
         Dim CNT As Integer = 0
         Dim TotalCnt As Integer = 0
-        Dim BuildingName As String = ""
-        If TableExist(myCon, BuildingName, WSREC.DBDir, "so", False) = True Then
+        If TableExist(myCon, "", WSREC.DBDir, "so", False) = True Then
             Try
                 strSQL = " SELECT * FROM so"
                 MyData = My_SELECT(myCon, strSQL, WSREC.DBDir)

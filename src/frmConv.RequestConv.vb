@@ -22,7 +22,7 @@ Partial Public Class frmConv
         Dim dt0 As DataTable = Nothing
 
         Dim k As Integer = 0
-        Dim sMsg As String = ""
+        Dim Sex As String = ""
         Dim symd As String = ""
         Dim eymd As String = ""
 
@@ -125,8 +125,8 @@ Partial Public Class frmConv
 
                     ' The 7th character of the resident number decides sex: odd digits give 남,
                     ' anything else, including empty, gives 여.
-                    sMsg = Mid(clR.Jumin, 7, 1)
-                    If sMsg = "1" Or sMsg = "3" Or sMsg = "5" Or sMsg = "7" Or sMsg = "9" Then
+                    Sex = Mid(clR.Jumin, 7, 1)
+                    If Sex = "1" Or Sex = "3" Or Sex = "5" Or Sex = "7" Or Sex = "9" Then
                         clR.Sex = "남"
                     Else
                         clR.Sex = "여"

@@ -170,14 +170,14 @@ Partial Public Class frmConv
                                 If Is_Date(sangheiymd) = True And Is_Date(gigan) = True Then
                                     ' The period counts both end days. Example: 20230101 to
                                     ' 20230110 gives DateDiff 9, plus 1, so 10 days.
-                                    Call CLADataConv("tx치료기간", DateDiff("d", CStr(Format(Val(sangheiymd), "0000-00-00")), CStr(Format(Val(gigan), "0000-00-00"))) + 1, "")
+                                    Call CLADataConv("tx치료기간", DateDiff("d", Format(Val(sangheiymd), "0000-00-00"), Format(Val(gigan), "0000-00-00")) + 1, "")
                                 Else
                                     Call CLADataConv("tx치료기간", "", "")
                                 End If
                             ElseIf Trim(drs("sanghei_gigancheck") & "") = "진단일" Then
                                 Dim ymd As String = Trim(drs("sanghei_ymd") & "")
                                 If Is_Date(ymd) = True And Is_Date(gigan) = True Then
-                                    Call CLADataConv("tx치료기간", DateDiff("d", CStr(Format(Val(drs("sanghei_ymd") & ""), "0000-00-00")), CStr(Format(Val(gigan), "0000-00-00"))) + 1, "")
+                                    Call CLADataConv("tx치료기간", DateDiff("d", Format(Val(drs("sanghei_ymd") & ""), "0000-00-00"), Format(Val(gigan), "0000-00-00")) + 1, "")
                                 Else
                                     Call CLADataConv("tx치료기간", "", "")
                                 End If

@@ -12,10 +12,10 @@ Partial Public Class frmConv
     ''' </summary>
     Private Function SasanConv() As Boolean
         Dim SQLS As String = ""
-        Dim SASANTable As DataTable = Nothing
+        Dim JinlistTable As DataTable = Nothing
         Dim SQLW As String = ""
-        Dim SepaWonjangTable As DataTable = Nothing
-        Dim SepaWonjang As DataRow
+        Dim SasanTable As DataTable = Nothing
+        Dim SasanRow As DataRow
         Dim RecCnt As Integer
         Dim RecCnt2 As Integer = 0
         Dim Sex As String = ""
@@ -39,14 +39,14 @@ Partial Public Class frmConv
             End If
             ' Rows are processed from the highest jl_num down.
             SQLS = SQLS & " ORDER BY jl_num DESC "
-            SASANTable = My_SELECT(myCon, SQLS, WSREC.DBDir)
+            JinlistTable = My_SELECT(myCon, SQLS, WSREC.DBDir)
         Catch ex As Exception
-            ' On failure SASANTable stays Nothing, so the check below returns False.
+            ' On failure JinlistTable stays Nothing, so the check below returns False.
             ErrLog("csp제증명Conv", "Frm제증명Conv.SasanConv()", SQLS, True)
         End Try
         ' Stops before any form metadata is set when there is nothing to convert.
-        If SASANTable Is Nothing OrElse SASANTable.Rows.Count = 0 Then
-            SASANTable = Nothing
+        If JinlistTable Is Nothing OrElse JinlistTable.Rows.Count = 0 Then
+            JinlistTable = Nothing
             Return False
         End If
         CertificateListRecordClear(clR)
@@ -62,25 +62,25 @@ Partial Public Class frmConv
             Call FormAttrDownLoad(clR.Form, clR.Version)
         End If
 
-        RecCnt = SASANTable.Rows.Count
-        For Each SASAN As DataRow In SASANTable.Rows
+        RecCnt = JinlistTable.Rows.Count
+        For Each JinlistRow As DataRow In JinlistTable.Rows
             ' Lets the form repaint the progress text and bar while the loop runs.
             Application.DoEvents()
             RecCnt2 = RecCnt2 + 1
-            Bar.Text = "사산증명서 ( " & CStr(RecCnt2) & " / " & CStr(RecCnt) & " ) " & Trim(SASAN.Item("jl_num") & "") & " " & Trim(SASAN.Item("jl_chart") & "") & " " & Trim(SASAN.Item("jl_suname") & "")
+            Bar.Text = "사산증명서 ( " & CStr(RecCnt2) & " / " & CStr(RecCnt) & " ) " & Trim(JinlistRow.Item("jl_num") & "") & " " & Trim(JinlistRow.Item("jl_chart") & "") & " " & Trim(JinlistRow.Item("jl_suname") & "")
             ' RecCnt is at least 1 here, so the division is safe. For example, record 3 of 8 gives
             ' 37.5.
             Bar.Value = (RecCnt2 / RecCnt) * 100
 
             ' clR is shared across iterations; each field below is overwritten for every record.
-            clR.Saup = Trim(SASAN.Item("jl_saup") & "")
-            clR.Num = Trim(SASAN.Item("jl_num") & "")
-            clR.Chart = Trim(SASAN.Item("jl_chart") & "")
-            clR.Suname = Trim(SASAN.Item("jl_suname") & "")
-            clR.Balhang = Trim(SASAN.Item("jl_ymd") & "")
-            clR.Jinchal = Trim(SASAN.Item("jl_jinchal") & "")
-            clR.Meonheo = Trim(SASAN.Item("jl_meonheo") & "")
-            clR.Username = Trim(SASAN.Item("jl_inuser") & "")
+            clR.Saup = Trim(JinlistRow.Item("jl_saup") & "")
+            clR.Num = Trim(JinlistRow.Item("jl_num") & "")
+            clR.Chart = Trim(JinlistRow.Item("jl_chart") & "")
+            clR.Suname = Trim(JinlistRow.Item("jl_suname") & "")
+            clR.Balhang = Trim(JinlistRow.Item("jl_ymd") & "")
+            clR.Jinchal = Trim(JinlistRow.Item("jl_jinchal") & "")
+            clR.Meonheo = Trim(JinlistRow.Item("jl_meonheo") & "")
+            clR.Username = Trim(JinlistRow.Item("jl_inuser") & "")
 
             Try
                 ' Decryptsql adds a column aliased Jumin, which is read below as "jumin". DataRow
@@ -90,7 +90,7 @@ Partial Public Class frmConv
                 ' The detail row is matched on the list row's number. Only the first joined row is
                 ' used.
                 SQLW = SQLW & " WHERE ss_num = '" & clR.Num & "' "
-                SepaWonjangTable = My_SELECT(myCon, SQLW, WSREC.DBDir)
+                SasanTable = My_SELECT(myCon, SQLW, WSREC.DBDir)
             Catch ex As Exception
                 ' A failed detail query is logged and only this record is skipped.
                 ErrLog("csp제증명Conv", "Frm제증명Conv.SasanConv()", SQLW, True)
@@ -98,15 +98,15 @@ Partial Public Class frmConv
             End Try
 
             ' A record with no detail or patient row is skipped without a log entry.
-            If SepaWonjangTable.Rows.Count = 0 Then
+            If SasanTable.Rows.Count = 0 Then
                 Continue For
             End If
 
-            SepaWonjang = SepaWonjangTable.Rows(0)
+            SasanRow = SasanTable.Rows(0)
 
-            clR.Yuhyung = Trim(SepaWonjang.Item("ss_yuhyung") & "")
-            clR.Jumin = DecryptValue(Trim(SepaWonjang.Item("jumin") & ""), WSREC.Setup237)
-            clR.Birth = Trim(SepaWonjang.Item("wj_birthday") & "")
+            clR.Yuhyung = Trim(SasanRow.Item("ss_yuhyung") & "")
+            clR.Jumin = DecryptValue(Trim(SasanRow.Item("jumin") & ""), WSREC.Setup237)
+            clR.Birth = Trim(SasanRow.Item("wj_birthday") & "")
             ' The birthday is kept only if it forms a real date, for example "19850312" gives
             ' "1985-03-12". "19851340" gives "1985-13-40" and is cleared. An empty value becomes
             ' 0, giving "0000-00-00", and is also cleared.
@@ -122,11 +122,11 @@ Partial Public Class frmConv
             Else
                 clR.Sex = "여"
             End If
-            clR.Tel = Trim(SepaWonjang.Item("wj_tel") & "")
-            clR.Post = Trim(SepaWonjang.Item("ss_msksupost") & "")
-            clR.Juso = Trim(SepaWonjang.Item("ss_bmjuso") & "")
+            clR.Tel = Trim(SasanRow.Item("wj_tel") & "")
+            clR.Post = Trim(SasanRow.Item("ss_msksupost") & "")
+            clR.Juso = Trim(SasanRow.Item("ss_bmjuso") & "")
 
-            clR.DoctorName = Trim(SepaWonjang.Item("ss_doctorname") & "")
+            clR.DoctorName = Trim(SasanRow.Item("ss_doctorname") & "")
             clR.Yoyangkiho = HosInfoSeek(clR.Saup, "001")
             clR.SaupNo = HosInfoSeek(clR.Saup, "007")
             ' The hospital name joins two info items with a space.
@@ -150,9 +150,9 @@ Partial Public Class frmConv
                     ' The number is zero-padded into the serial layout, so "123" becomes
                     ' "0000-000123".
                     Call CLADataConv("lb연번호", Format(Val(clR.Num), "0000-000000"), "")
-                    Call CLADataConv("tx부성명", Trim(SepaWonjang.Item("ss_bname") & ""), "")
-                    Call CLADataConv("tx부나이", Trim(SepaWonjang.Item("ss_bage") & ""), "")
-                    Call CLADataConv("dt부생년월일", Trim(SepaWonjang.Item("ss_bymd") & ""), "")
+                    Call CLADataConv("tx부성명", Trim(SasanRow.Item("ss_bname") & ""), "")
+                    Call CLADataConv("tx부나이", Trim(SasanRow.Item("ss_bage") & ""), "")
+                    Call CLADataConv("dt부생년월일", Trim(SasanRow.Item("ss_bymd") & ""), "")
                     ' There is no source column for occupation, so it is always written blank.
                     Call CLADataConv("tx부직업", "", "")
                     Call CLADataConv("tx수진자명", clR.Suname, "")
@@ -163,47 +163,47 @@ Partial Public Class frmConv
                     Call CLADataConv("tx우편번호", clR.Post, "")
                     Call CLADataConv("tx주소", clR.Juso, "")
                     Call CLADataConv("tt사산장소", "사 산 장 소", "")
-                    Call CLADataConv("tx사산장소우편번호", Trim(SepaWonjang.Item("ss_msksupost") & ""), "")
-                    Call CLADataConv("tx사산장소", Trim(SepaWonjang.Item("ss_sasanjuso") & ""), "")
+                    Call CLADataConv("tx사산장소우편번호", Trim(SasanRow.Item("ss_msksupost") & ""), "")
+                    Call CLADataConv("tx사산장소", Trim(SasanRow.Item("ss_sasanjuso") & ""), "")
                     ' Each co group works as one-of-many. The matching option index, from "000"
                     ' upward, gets "1" and every other option gets "0". A code outside 1–6 writes
                     ' nothing for this group.
-                    If Trim(SepaWonjang.Item("ss_sasanjusogunun") & "") = "1" Then
+                    If Trim(SasanRow.Item("ss_sasanjusogunun") & "") = "1" Then
                         Call CLADataConv("co사산장소", "1", "000")
                         Call CLADataConv("co사산장소", "0", "001")
                         Call CLADataConv("co사산장소", "0", "002")
                         Call CLADataConv("co사산장소", "0", "003")
                         Call CLADataConv("co사산장소", "0", "004")
                         Call CLADataConv("co사산장소", "0", "005")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasanjusogunun") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasanjusogunun") & "") = "2" Then
                         Call CLADataConv("co사산장소", "0", "000")
                         Call CLADataConv("co사산장소", "1", "001")
                         Call CLADataConv("co사산장소", "0", "002")
                         Call CLADataConv("co사산장소", "0", "003")
                         Call CLADataConv("co사산장소", "0", "004")
                         Call CLADataConv("co사산장소", "0", "005")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasanjusogunun") & "") = "3" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasanjusogunun") & "") = "3" Then
                         Call CLADataConv("co사산장소", "0", "000")
                         Call CLADataConv("co사산장소", "0", "001")
                         Call CLADataConv("co사산장소", "1", "002")
                         Call CLADataConv("co사산장소", "0", "003")
                         Call CLADataConv("co사산장소", "0", "004")
                         Call CLADataConv("co사산장소", "0", "005")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasanjusogunun") & "") = "4" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasanjusogunun") & "") = "4" Then
                         Call CLADataConv("co사산장소", "0", "000")
                         Call CLADataConv("co사산장소", "0", "001")
                         Call CLADataConv("co사산장소", "0", "002")
                         Call CLADataConv("co사산장소", "1", "003")
                         Call CLADataConv("co사산장소", "0", "004")
                         Call CLADataConv("co사산장소", "0", "005")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasanjusogunun") & "") = "5" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasanjusogunun") & "") = "5" Then
                         Call CLADataConv("co사산장소", "0", "000")
                         Call CLADataConv("co사산장소", "0", "001")
                         Call CLADataConv("co사산장소", "0", "002")
                         Call CLADataConv("co사산장소", "0", "003")
                         Call CLADataConv("co사산장소", "1", "004")
                         Call CLADataConv("co사산장소", "0", "005")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasanjusogunun") & "") = "6" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasanjusogunun") & "") = "6" Then
                         Call CLADataConv("co사산장소", "0", "000")
                         Call CLADataConv("co사산장소", "0", "001")
                         Call CLADataConv("co사산장소", "0", "002")
@@ -212,146 +212,146 @@ Partial Public Class frmConv
                         Call CLADataConv("co사산장소", "1", "005")
                     End If
                     Call CLADataConv("tx기타사산장소", "", "")
-                    Call CLADataConv("dt사산일", Trim(SepaWonjang.Item("ss_sasanymd") & ""), "")
+                    Call CLADataConv("dt사산일", Trim(SasanRow.Item("ss_sasanymd") & ""), "")
                     ' An empty time is still written, as an empty value.
-                    If Trim(SepaWonjang.Item("ss_sasanhm") & "") <> "" Then
-                        Call CLADataConv("dt사산시간", Trim(SepaWonjang.Item("ss_sasanhm") & ""), "")
+                    If Trim(SasanRow.Item("ss_sasanhm") & "") <> "" Then
+                        Call CLADataConv("dt사산시간", Trim(SasanRow.Item("ss_sasanhm") & ""), "")
                     Else
                         Call CLADataConv("dt사산시간", "", "")
                     End If
                     ' Codes 1–3 map to options 000–002; any other code leaves the group unwritten.
-                    If Trim(SepaWonjang.Item("ss_sasansex") & "") = "1" Then
+                    If Trim(SasanRow.Item("ss_sasansex") & "") = "1" Then
                         Call CLADataConv("co사산아성별", "1", "000")
                         Call CLADataConv("co사산아성별", "0", "001")
                         Call CLADataConv("co사산아성별", "0", "002")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasansex") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasansex") & "") = "2" Then
                         Call CLADataConv("co사산아성별", "0", "000")
                         Call CLADataConv("co사산아성별", "1", "001")
                         Call CLADataConv("co사산아성별", "0", "002")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasansex") & "") = "3" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasansex") & "") = "3" Then
                         Call CLADataConv("co사산아성별", "0", "000")
                         Call CLADataConv("co사산아성별", "0", "001")
                         Call CLADataConv("co사산아성별", "1", "002")
                     End If
-                    Call CLADataConv("tx임신기간주", Trim(SepaWonjang.Item("ss_imsin") & ""), "")
+                    Call CLADataConv("tx임신기간주", Trim(SasanRow.Item("ss_imsin") & ""), "")
                     Call CLADataConv("tx임신기간일", "", "")
-                    If Trim(SepaWonjang.Item("ss_gumsa") & "") = "1" Then
+                    If Trim(SasanRow.Item("ss_gumsa") & "") = "1" Then
                         Call CLADataConv("co혈액검사", "1", "000")
                         Call CLADataConv("co혈액검사", "0", "001")
-                    ElseIf Trim(SepaWonjang.Item("ss_gumsa") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_gumsa") & "") = "2" Then
                         Call CLADataConv("co혈액검사", "0", "000")
                         Call CLADataConv("co혈액검사", "1", "001")
                     End If
                     ' "0" or empty clears all three boxes and the count.
-                    If Trim(SepaWonjang.Item("ss_datea") & "") = "0" Or Trim(SepaWonjang.Item("ss_datea") & "") = "" Then
+                    If Trim(SasanRow.Item("ss_datea") & "") = "0" Or Trim(SasanRow.Item("ss_datea") & "") = "" Then
                         Call CLADataConv("co다태", "0", "000")
                         Call CLADataConv("co다태", "0", "001")
                         Call CLADataConv("co다태", "0", "002")
                         Call CLADataConv("tx다태수", "", "")
-                    ElseIf Trim(SepaWonjang.Item("ss_datea") & "") = "1" Then
+                    ElseIf Trim(SasanRow.Item("ss_datea") & "") = "1" Then
                         Call CLADataConv("co다태", "1", "000")
                         Call CLADataConv("co다태", "0", "001")
                         Call CLADataConv("co다태", "0", "002")
                         Call CLADataConv("tx다태수", "", "")
-                    ElseIf Trim(SepaWonjang.Item("ss_datea") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_datea") & "") = "2" Then
                         Call CLADataConv("co다태", "0", "000")
                         Call CLADataConv("co다태", "1", "001")
                         Call CLADataConv("co다태", "0", "002")
                         Call CLADataConv("tx다태수", "", "")
-                    ElseIf Trim(SepaWonjang.Item("ss_datea") & "") >= "3" Then
+                    ElseIf Trim(SasanRow.Item("ss_datea") & "") >= "3" Then
                         Call CLADataConv("co다태", "0", "000")
                         Call CLADataConv("co다태", "0", "001")
                         Call CLADataConv("co다태", "1", "002")
-                        Call CLADataConv("tx다태수", Trim(SepaWonjang.Item("ss_dateatext") & ""), "")
+                        Call CLADataConv("tx다태수", Trim(SasanRow.Item("ss_dateatext") & ""), "")
                     End If
-                    If Trim(SepaWonjang.Item("ss_dateasubun") & "") = "1" Then
+                    If Trim(SasanRow.Item("ss_dateasubun") & "") = "1" Then
                         Call CLADataConv("co출산순위", "1", "000")
                         Call CLADataConv("co출산순위", "0", "001")
                         Call CLADataConv("co출산순위", "0", "002")
                         Call CLADataConv("co출산순위", "0", "003")
-                    ElseIf Trim(SepaWonjang.Item("ss_dateasubun") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_dateasubun") & "") = "2" Then
                         Call CLADataConv("co출산순위", "0", "000")
                         Call CLADataConv("co출산순위", "1", "001")
                         Call CLADataConv("co출산순위", "0", "002")
                         Call CLADataConv("co출산순위", "0", "003")
-                    ElseIf Trim(SepaWonjang.Item("ss_dateasubun") & "") = "3" Then
+                    ElseIf Trim(SasanRow.Item("ss_dateasubun") & "") = "3" Then
                         Call CLADataConv("co출산순위", "0", "000")
                         Call CLADataConv("co출산순위", "0", "001")
                         Call CLADataConv("co출산순위", "1", "002")
                         Call CLADataConv("co출산순위", "0", "003")
-                    ElseIf Trim(SepaWonjang.Item("ss_dateasubun") & "") = "4" Then
+                    ElseIf Trim(SasanRow.Item("ss_dateasubun") & "") = "4" Then
                         Call CLADataConv("co출산순위", "0", "000")
                         Call CLADataConv("co출산순위", "0", "001")
                         Call CLADataConv("co출산순위", "0", "002")
                         Call CLADataConv("co출산순위", "1", "003")
                     End If
-                    Call CLADataConv("tx출생수", Trim(SepaWonjang.Item("ss_babys") & ""), "")
-                    Call CLADataConv("tx출생남", Trim(SepaWonjang.Item("ss_males") & ""), "")
-                    Call CLADataConv("tx출생여", Trim(SepaWonjang.Item("ss_females") & ""), "")
-                    Call CLADataConv("tx사산수", Trim(SepaWonjang.Item("ss_deads") & ""), "")
+                    Call CLADataConv("tx출생수", Trim(SasanRow.Item("ss_babys") & ""), "")
+                    Call CLADataConv("tx출생남", Trim(SasanRow.Item("ss_males") & ""), "")
+                    Call CLADataConv("tx출생여", Trim(SasanRow.Item("ss_females") & ""), "")
+                    Call CLADataConv("tx사산수", Trim(SasanRow.Item("ss_deads") & ""), "")
                     ' The single stillbirth count "1" goes into the male, female or unknown field
                     ' by code. "0" clears all three, and other codes write nothing.
-                    If Trim(SepaWonjang.Item("ss_deadgubun") & "") = "0" Then
+                    If Trim(SasanRow.Item("ss_deadgubun") & "") = "0" Then
                         Call CLADataConv("tx사산남", "", "")
                         Call CLADataConv("tx사산여", "", "")
                         Call CLADataConv("tx사산불상", "", "")
-                    ElseIf Trim(SepaWonjang.Item("ss_deadgubun") & "") = "1" Then
+                    ElseIf Trim(SasanRow.Item("ss_deadgubun") & "") = "1" Then
                         Call CLADataConv("tx사산남", "1", "")
                         Call CLADataConv("tx사산여", "", "")
                         Call CLADataConv("tx사산불상", "", "")
-                    ElseIf Trim(SepaWonjang.Item("ss_deadgubun") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_deadgubun") & "") = "2" Then
                         Call CLADataConv("tx사산남", "", "")
                         Call CLADataConv("tx사산여", "1", "")
                         Call CLADataConv("tx사산불상", "", "")
-                    ElseIf Trim(SepaWonjang.Item("ss_deadgubun") & "") = "3" Then
+                    ElseIf Trim(SasanRow.Item("ss_deadgubun") & "") = "3" Then
                         Call CLADataConv("tx사산남", "", "")
                         Call CLADataConv("tx사산여", "", "")
                         Call CLADataConv("tx사산불상", "1", "")
                     End If
                     ' Code 6 maps to the fifth option, 004. Code 5 and any other code write
                     ' nothing for this group.
-                    If Trim(SepaWonjang.Item("ss_sasangubun") & "") = "1" Then
+                    If Trim(SasanRow.Item("ss_sasangubun") & "") = "1" Then
                         Call CLADataConv("co사산종류", "1", "000")
                         Call CLADataConv("co사산종류", "0", "001")
                         Call CLADataConv("co사산종류", "0", "002")
                         Call CLADataConv("co사산종류", "0", "003")
                         Call CLADataConv("co사산종류", "0", "004")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasangubun") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasangubun") & "") = "2" Then
                         Call CLADataConv("co사산종류", "0", "000")
                         Call CLADataConv("co사산종류", "1", "001")
                         Call CLADataConv("co사산종류", "0", "002")
                         Call CLADataConv("co사산종류", "0", "003")
                         Call CLADataConv("co사산종류", "0", "004")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasangubun") & "") = "3" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasangubun") & "") = "3" Then
                         Call CLADataConv("co사산종류", "0", "000")
                         Call CLADataConv("co사산종류", "0", "001")
                         Call CLADataConv("co사산종류", "1", "002")
                         Call CLADataConv("co사산종류", "0", "003")
                         Call CLADataConv("co사산종류", "0", "004")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasangubun") & "") = "4" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasangubun") & "") = "4" Then
                         Call CLADataConv("co사산종류", "0", "000")
                         Call CLADataConv("co사산종류", "0", "001")
                         Call CLADataConv("co사산종류", "0", "002")
                         Call CLADataConv("co사산종류", "1", "003")
                         Call CLADataConv("co사산종류", "0", "004")
-                    ElseIf Trim(SepaWonjang.Item("ss_sasangubun") & "") = "6" Then
+                    ElseIf Trim(SasanRow.Item("ss_sasangubun") & "") = "6" Then
                         Call CLADataConv("co사산종류", "0", "000")
                         Call CLADataConv("co사산종류", "0", "001")
                         Call CLADataConv("co사산종류", "0", "002")
                         Call CLADataConv("co사산종류", "0", "003")
                         Call CLADataConv("co사산종류", "1", "004")
                     End If
-                    Call CLADataConv("tx사산원인", Trim(SepaWonjang.Item("ss_sasancause") & ""), "")
+                    Call CLADataConv("tx사산원인", Trim(SasanRow.Item("ss_sasancause") & ""), "")
                     ' Codes 1 and 2 select the two reason options; other codes leave both
                     ' unwritten.
-                    If Trim(SepaWonjang.Item("ss_ingong") & "") = "1" Then
+                    If Trim(SasanRow.Item("ss_ingong") & "") = "1" Then
                         Call CLADataConv("co임신중절사유", "1", "000")
                         Call CLADataConv("co임신중절사유", "0", "001")
-                    ElseIf Trim(SepaWonjang.Item("ss_ingong") & "") = "2" Then
+                    ElseIf Trim(SasanRow.Item("ss_ingong") & "") = "2" Then
                         Call CLADataConv("co임신중절사유", "0", "000")
                         Call CLADataConv("co임신중절사유", "1", "001")
                     End If
-                    Call CLADataConv("tx상병", Trim(SepaWonjang.Item("ss_ingongskcode") & ""), "")
+                    Call CLADataConv("tx상병", Trim(SasanRow.Item("ss_ingongskcode") & ""), "")
 
                     Call CLADataConv("dt발행일", clR.Balhang, "")
                     Call CLADataConv("lb병원명칭", clR.HosName, "")
@@ -388,8 +388,8 @@ Partial Public Class frmConv
         Next
         ' Runs once after all records, with the same kind code used in the list query.
         Call JindanListConv("27")
-        SASANTable = Nothing
-        SepaWonjangTable = Nothing
+        JinlistTable = Nothing
+        SasanTable = Nothing
         Return True
     End Function
 #End Region

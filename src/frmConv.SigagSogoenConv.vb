@@ -17,7 +17,7 @@ Partial Public Class frmConv
     Private Function SigagSogoenConv() As String
 
         Dim mySQL As String = "" : Dim myList As DataTable = Nothing
-        Dim sqlCount As String = "" : Dim myTmp As DataTable = Nothing
+        Dim sqlDetail As String = "" : Dim myTmp As DataTable = Nothing
         Dim maxCount As Integer : Dim nowCount As Integer = 0
         Dim sDate As String = "" : Dim eDate As String = ""
 
@@ -88,14 +88,14 @@ Partial Public Class frmConv
             Try
                 ' The column read later as "jumin" is the decrypted value that this expression
                 ' adds.
-                sqlCount = " SELECT *, " & Decryptsql("sigag_jumin", "Jumin") & "  FROM sigagsogen"
+                sqlDetail = " SELECT *, " & Decryptsql("sigag_jumin", "Jumin") & "  FROM sigagsogen"
                 ' The inner join drops reports whose chart has no wj row, so those reports are
                 ' skipped.
-                sqlCount &= " INNER JOIN wj ON sigag_chartnum = wj_chart "
-                sqlCount &= " WHERE sigag_num = '" & MySqlHelper.EscapeString(clR.Num) & "' "
-                myTmp = My_SELECT(myCon, sqlCount, WSREC.DBDir)
+                sqlDetail &= " INNER JOIN wj ON sigag_chartnum = wj_chart "
+                sqlDetail &= " WHERE sigag_num = '" & MySqlHelper.EscapeString(clR.Num) & "' "
+                myTmp = My_SELECT(myCon, sqlDetail, WSREC.DBDir)
             Catch ex As Exception
-                ErrLog("csp제증명Conv", "Frm제증명Conv.SigagSogoenConv()", sqlCount, True)
+                ErrLog("csp제증명Conv", "Frm제증명Conv.SigagSogoenConv()", sqlDetail, True)
                 Continue For
             End Try
 
@@ -139,7 +139,7 @@ Partial Public Class frmConv
             clR.HosJuso = HosInfoSeek(clR.Saup, "012")          '주소
             clR.HosTel = HosInfoSeek(clR.Saup, "008")           '병원전화
             clR.HosFax = HosInfoSeek(clR.Saup, "009")           'FAX번호
-            ' This must run before 126, which reads the Kwamok value it fills.
+            ' This must run before the KwamokName lookup below, which reads the Kwamok value it fills.
             DocInfoSeek(clR.Meonheo, clR.Balhang, clR.Saup, clR.DoctorName, clR.Kwamok, clR.License, clR.Jongbl)    '의사정보
             ' Subject codes are looked up under the "16" prefix.
             clR.KwamokName = ktMyungSeek("16" & clR.Kwamok)     '과목 

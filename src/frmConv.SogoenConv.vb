@@ -153,13 +153,13 @@ Partial Public Class frmConv
                     CLADataConv("dt진료기간1", Trim(Rows_Sg("so_toymd") & ""))
 
 
-                    Dim S_1 As String = Trim(Rows_Sg("so_fromymd") & "")
-                    Dim S_2 As String = Trim(Rows_Sg("so_toymd") & "")
-                    If Is_Date(S_1) And Is_Date(S_2) Then
+                    Dim FromYmd As String = Trim(Rows_Sg("so_fromymd") & "")
+                    Dim ToYmd As String = Trim(Rows_Sg("so_toymd") & "")
+                    If Is_Date(FromYmd) And Is_Date(ToYmd) Then
                         ' Inclusive day count of the treatment period. For example, 20240101 to
                         ' 20240103 formats to 2024-01-01 and 2024-01-03, and DateDiff gives 2, so
                         ' 3 days are stored.
-                        CLADataConv("tx진료기간", DateDiff("d", Format(Val(S_1), "0000-00-00"), Format(Val(S_2), "0000-00-00"), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1)
+                        CLADataConv("tx진료기간", DateDiff("d", Format(Val(FromYmd), "0000-00-00"), Format(Val(ToYmd), "0000-00-00"), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) + 1)
                     Else
                         CLADataConv("tx진료기간", "")
                     End If

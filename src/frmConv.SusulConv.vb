@@ -11,7 +11,7 @@ Partial Public Class frmConv
 
         Dim SQL As String = ""
         Dim SuInfRs As DataTable = Nothing
-        Dim SuWjRs As String = ""
+        Dim SuWjSql As String = ""
         Dim rsWj As DataTable = Nothing
         Dim RowCnt As Integer
         Dim RowNum As Integer = 0
@@ -84,12 +84,12 @@ Partial Public Class frmConv
             clR.Username = Trim(rw("jl_inuser") & "")
 
             Try
-                SuWjRs = " SELECT *, " & Decryptsql("susul_sujumin", "Jumin") & "  FROM susul"
-                SuWjRs = SuWjRs & " INNER JOIN wj ON susul_chartnum = wj_chart "
-                SuWjRs = SuWjRs & " WHERE susul_num = '" & MySqlHelper.EscapeString(clR.Num) & "' "
-                rsWj = My_SELECT(myCon, SuWjRs, WSREC.DBDir)
+                SuWjSql = " SELECT *, " & Decryptsql("susul_sujumin", "Jumin") & "  FROM susul"
+                SuWjSql = SuWjSql & " INNER JOIN wj ON susul_chartnum = wj_chart "
+                SuWjSql = SuWjSql & " WHERE susul_num = '" & MySqlHelper.EscapeString(clR.Num) & "' "
+                rsWj = My_SELECT(myCon, SuWjSql, WSREC.DBDir)
             Catch ex As Exception
-                ErrLog("csp제증명Conv", "Frm제증명Conv.SusulConv()", SuWjRs, True)
+                ErrLog("csp제증명Conv", "Frm제증명Conv.SusulConv()", SuWjSql, True)
                 ' If the susul lookup fails, the error is logged and only this row is skipped.
                 Continue For
             End Try

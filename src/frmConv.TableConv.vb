@@ -12,9 +12,9 @@ Partial Public Class frmConv
     Inherits DevComponents.DotNetBar.OfficeForm
 
     Private Sub SusulTblConv()
-        Dim readonlySaups As List(Of String)
-        Dim SaupArr As String     'cs2002 사업자 배열순번
-        Dim SaupQuery As String
+        Dim Saups As List(Of String)
+        Dim FirstSaup As String     'cs2002 첫 사업자
+        Dim OtQuery As String
         Dim dbResults As List(Of cspModels.Cs2002.Ot)
         Dim OperationObjects As List(Of cspModels.Cs2002.Operation)
         ' Conversion runs only when both the source table ot and the target table operation exist;
@@ -22,14 +22,14 @@ Partial Public Class frmConv
         If modCommon.TableExist(modCommon.myCon, "", modCommon.WSREC.DBDir, "ot", False) = False Then Exit Sub
         If modCommon.TableExist(modCommon.myCon, "", modCommon.WSREC.DBDir, "operation", False) = False Then Exit Sub
 
-        readonlySaups = modCommon.GetSaups(False)
+        Saups = modCommon.GetSaups(False)
         ' With no entry from GetSaups there is nothing to convert, so the step ends before reading
         ' ot.
-        If readonlySaups.Count = 0 Then Exit Sub
+        If Saups.Count = 0 Then Exit Sub
 
-        SaupArr = readonlySaups.First
-        SaupQuery = " SELECT * FROM ot ORDER BY ot_ymd, ot_chart "
-        dbResults = modCommon.DpQuery(Of cspModels.Cs2002.Ot)(modCommon.myCon, SaupQuery, modCommon.WSREC.DBDir, "cs2002")
+        FirstSaup = Saups.First
+        OtQuery = " SELECT * FROM ot ORDER BY ot_ymd, ot_chart "
+        dbResults = modCommon.DpQuery(Of cspModels.Cs2002.Ot)(modCommon.myCon, OtQuery, modCommon.WSREC.DBDir, "cs2002")
         OperationObjects = New List(Of cspModels.Cs2002.Operation)
         ' Every ot row is mapped to an Operation first, so the copy loop below works only on the
         ' new model.
@@ -41,7 +41,7 @@ Partial Public Class frmConv
             ' running the conversion again adds no duplicates.
             If modConv.ExistOp(oneResult.Chart, oneResult.Symd) Then
             Else
-                oneResult.Saup = SaupArr
+                oneResult.Saup = FirstSaup
                 modConv.SaveOp(oneResult)
             End If
         Next
@@ -75,7 +75,7 @@ Partial Public Class frmConv
         Dim Chart, Yuhyung, Ymd, Gubun, EtcCode, CapNo As String
         Dim ImageFile As String
         Dim CaBlob() As Byte = Nothing, LastFilePath As String
-        Dim SaveFile As String
+        Dim SaveDir As String
         Dim InCaAuto As Integer
         Dim FileExt As String = ""
         Dim DirYear As String
@@ -136,16 +136,16 @@ Partial Public Class frmConv
             ImageFile = Replace(modCommon.WSREC.CapDir & "\" & DirYear & "\" & EtcCode & "\" & Chart & Ymd & Format(Val(CapNo), "000") & FileExt, "/", "\").Replace("\\20", "\20")
 
             '현재 프로그램상의 경로
-            SaveFile = Application.StartupPath & "\" & "CAPTURE" & "\" & DirYear & "\" & EtcCode
+            SaveDir = Application.StartupPath & "\" & "CAPTURE" & "\" & DirYear & "\" & EtcCode
             LastFilePath = ""
             '현재 프로그램 경로에 저장할 디렉토리 있는지 확인 후 없으면 생성 
-            If Directory.Exists(SaveFile) = False Then Directory.CreateDirectory(SaveFile)
+            If Directory.Exists(SaveDir) = False Then Directory.CreateDirectory(SaveDir)
 
             ' A row whose image file is missing is neither inserted nor marked 'Y', so it is tried
             ' again on the next run.
             If File.Exists(ImageFile) = True Then
                 Dim fInfo As FileInfo = New FileInfo(ImageFile)  '위에서 구한 이미지파일 경로로 FileInfo 인스턴스를 만듭니다.
-                LastFilePath = SaveFile & "\" & fInfo.Name
+                LastFilePath = SaveDir & "\" & fInfo.Name
                 '내 파일경로 기존 경로 복사
                 '이미 있으면 Pass
                 If File.Exists(LastFilePath) = False Then
@@ -410,12 +410,12 @@ Partial Public Class frmConv
         If ChoRec.Rows.Count > 0 Then
 
             For i As Integer = 0 To ChoRec.Rows.Count - 1
-                RealNum = CStr(Trim(ChoRec.Rows(i).Item(0) & ""))
+                RealNum = Trim(ChoRec.Rows(i).Item(0) & "")
 
                 Try
                     Dim Ch_ymd As String
                     Ch_ymd = Mid(RealNum, 3)
-                    Bar.Value = Int((CDbl(i) + 1) / CDbl(ChoRec.Rows.Count) * 100)
+                    Bar.Value = Int((i + 1) / ChoRec.Rows.Count * 100)
                     ' Only names made of "ch" plus six digits, e.g. ch202103, are treated as
                     ' support tables; other ch-prefixed tables are skipped.
                     If IsNumeric(Ch_ymd) AndAlso Ch_ymd.Length = 6 Then
@@ -489,22 +489,22 @@ UPDATE gd05 SET gd_okchk = '{0}' WHERE gd_auto = {1} ", PcrOk, Auto)
     Private Sub SetupConv()
         Dim UpdateStr As String
         Dim su_value As String
-        Dim readonlySetUpTable As DataTable
+        Dim SetupTable As DataTable
         UpdateStr = " SELECT su_value FROM setup "
         UpdateStr += " WHERE su_kwamok = '00' "
         UpdateStr += " AND su_no = '101' "
 
-        readonlySetUpTable = modCommon.My_SELECT(modCommon.myCon, UpdateStr, modCommon.WSREC.DBDir)
+        SetupTable = modCommon.My_SELECT(modCommon.myCon, UpdateStr, modCommon.WSREC.DBDir)
 
-        If readonlySetUpTable.Rows.Count > 0 Then
+        If SetupTable.Rows.Count > 0 Then
             ' Only the first character is replaced with "4" and the rest is kept, e.g. "1ABC"
             ' becomes "4ABC"; a missing row gives "4".
-            su_value = "4" & Mid(Trim(CStr(readonlySetUpTable.Rows(0).Item("su_value"))), 2)
+            su_value = "4" & Mid(Trim(CStr(SetupTable.Rows(0).Item("su_value"))), 2)
         Else
             su_value = "4"
         End If
 
-        readonlySetUpTable = Nothing
+        SetupTable = Nothing
         ' The UPDATE changes only rows that already exist; when setup has no 00/101 row, nothing
         ' is written.
         UpdateStr = " UPDATE setup SET "
@@ -566,8 +566,8 @@ UPDATE gd05 SET gd_okchk = '{0}' WHERE gd_auto = {1} ", PcrOk, Auto)
 
 
         Dim sql As String
-        Dim pronewAuthRec As DataTable = Nothing
-        Dim authrec1 As DataTable = Nothing
+        Dim localCountRec As DataTable = Nothing
+        Dim serverCountRec As DataTable = Nothing
         PronewTblCheck()
         ' Program data is downloaded when pronew is missing, when the count query returns no row,
         ' or when the server's pronew holds more rows than the local one.
@@ -576,26 +576,26 @@ UPDATE gd05 SET gd_okchk = '{0}' WHERE gd_auto = {1} ", PcrOk, Auto)
         Else
             Try
                 sql = " SELECT COUNT(*) as cnt FROM pronew"
-                pronewAuthRec = modCommon.My_SELECT(myCon, sql, WSREC.DBDir)
+                localCountRec = modCommon.My_SELECT(myCon, sql, WSREC.DBDir)
 
-                If pronewAuthRec.Rows.Count = 0 Then
+                If localCountRec.Rows.Count = 0 Then
                     ProgramDataDown()
                 Else
-                    Dim toCount As Integer = pronewAuthRec.Rows(0).Item("cnt")
+                    Dim toCount As Integer = localCountRec.Rows(0).Item("cnt")
 
                     sql = " SELECT COUNT(*)  as cnt FROM pronew "
-                    authrec1 = modCommon.My_SELECT(svCon, sql, "test")
+                    serverCountRec = modCommon.My_SELECT(svCon, sql, "test")
 
-                    If authrec1.Rows.Count > 0 Then
-                        If authrec1.Rows(0).Item("cnt") > toCount Then
+                    If serverCountRec.Rows.Count > 0 Then
+                        If serverCountRec.Rows(0).Item("cnt") > toCount Then
                             ProgramDataDown()
                         End If
                     End If
 
-                    pronewAuthRec = Nothing
+                    localCountRec = Nothing
                 End If
             Catch ex As Exception
-                pronewAuthRec = Nothing
+                localCountRec = Nothing
             End Try
         End If
 

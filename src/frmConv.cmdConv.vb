@@ -225,7 +225,7 @@ Partial Public Class frmConv
         ' Only the first matching row is used.
         Dim dR As DataRow = dT.Rows(0)
         Dim Formname As String = Trim(dR("cf_formname") & "")
-        Dim Class_Renamed As String = Trim(dR("cf_class") & "")
+        Dim FormClass As String = Trim(dR("cf_class") & "")
         Dim Jungji As String = Trim(dR("cf_jungji") & "")
         Dim bFile As Byte() = If(dR.IsNull("cf_file"), Nothing, CType(dR("cf_file"), Byte()))
 
@@ -244,7 +244,7 @@ Partial Public Class frmConv
         SqlStr += " cf_form = '" & Form & "', "
         SqlStr += " cf_version = '" & Version & "', "
         SqlStr += " cf_formname = '" & SqlString(Formname) & "', "
-        SqlStr += " cf_class = '" & SqlString(Class_Renamed) & "', "
+        SqlStr += " cf_class = '" & SqlString(FormClass) & "', "
         SqlStr += " cf_file = '" & SqlString(cfFile) & "', "
         SqlStr += " cf_jungji = '" & SqlString(Jungji) & "', "
         SqlStr += " cf_etc1 = '', "
@@ -332,8 +332,8 @@ Partial Public Class frmConv
 
     Private Sub chkTerm_CheckedChanged(sender As Object, e As EventArgs) Handles chkTerm.CheckedChanged
 
-        ' 0 is Unchecked; Indeterminate enables the group just as Checked does.
-        If chkTerm.CheckState = 0 Then
+        ' Indeterminate enables the group just as Checked does.
+        If chkTerm.CheckState = CheckState.Unchecked Then
             grpTerm.Enabled = False
         Else
             grpTerm.Enabled = True
@@ -447,8 +447,7 @@ WHERE mc_jinchal > '00'"
             newStr(1) = "Y"
         End If
 
-        Dim setupValue As String = String.Join(",", newStr)
-        Call cspModCommon.SetupData.Update(HosCode, Kwamok, setupValue)
+        Call cspModCommon.SetupData.Update(HosCode, Kwamok, String.Join(",", newStr))
 
     End Sub
 

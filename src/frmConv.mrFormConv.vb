@@ -86,10 +86,8 @@ Partial Public Class frmConv
                 ' Only a form that had a sheet gets one back: for any other, sprForm still holds the
                 ' sheet of the form before it.
                 If row.IsNull("mrf_file") = False AndAlso CType(row("mrf_file"), Byte()).Length > 0 Then
-                    Dim imgbytes As Byte()
-                    imgbytes = CompressByte(FssFile)
                     Sql2 = " UPDATE mrform" _
-                         & " SET mrf_file = " & modCommon.Blob_To_Str(imgbytes) _
+                         & " SET mrf_file = " & modCommon.Blob_To_Str(CompressByte(FssFile)) _
                          & " WHERE mrf_code = '" & MySqlHelper.EscapeString(FormCode) & "' "
                     modCommon.My_EXECUTE(myCon, Sql2, "emr")
                 End If
@@ -223,48 +221,48 @@ Partial Public Class frmConv
         Section = oDom.CreateElement("F" & MrfCode)
         oDom.AppendChild(Section)
 
-        Dim mntxt As FormAttribute = New FormAttribute
+        Dim atrb As FormAttribute = New FormAttribute
 
         With Me.sprAttribute.ActiveSheet
             ' Writes one element per sheet row, from the first row down to the last row holding
             ' data.
             For J As Integer = 0 To .GetLastNonEmptyRow(FarPoint.Win.Spread.NonEmptyItemFlag.Data)
 
-                mntxt.Name = Trim(.GetText(J, 0))
-                mntxt.Type = Trim(.GetText(J, 1))
-                mntxt.inputType = Trim(.GetText(J, 2))
+                atrb.Name = Trim(.GetText(J, 0))
+                atrb.Type = Trim(.GetText(J, 1))
+                atrb.inputType = Trim(.GetText(J, 2))
 
                 ' Non-numeric Row, Col, Size and index cells are written as 0.
-                mntxt.Row = 0
-                If IsNumeric(.GetText(J, 3)) Then mntxt.Row = .GetText(J, 3)
+                atrb.Row = 0
+                If IsNumeric(.GetText(J, 3)) Then atrb.Row = .GetText(J, 3)
 
-                mntxt.Col = 0
-                If IsNumeric(.GetText(J, 4)) Then mntxt.Col = .GetText(J, 4)
+                atrb.Col = 0
+                If IsNumeric(.GetText(J, 4)) Then atrb.Col = .GetText(J, 4)
 
-                mntxt.Size = 0
-                If IsNumeric(.GetText(J, 5)) Then mntxt.Size = .GetText(J, 5)
+                atrb.Size = 0
+                If IsNumeric(.GetText(J, 5)) Then atrb.Size = .GetText(J, 5)
 
-                mntxt.xmlIndex = 0
-                If IsNumeric(.GetText(J, 6)) Then mntxt.xmlIndex = .GetText(J, 6)
+                atrb.xmlIndex = 0
+                If IsNumeric(.GetText(J, 6)) Then atrb.xmlIndex = .GetText(J, 6)
 
                 ' Value is always written empty, so no stored field values carry over into the new
                 ' XML.
-                mntxt.Value = ""
+                atrb.Value = ""
 
                 ' The element name comes from column 0. A name that is not a valid XML name makes
                 ' CreateElement throw.
-                Named = oDom.CreateElement(mntxt.Name)
+                Named = oDom.CreateElement(atrb.Name)
                 Section.AppendChild(Named)
 
-                InsertAttribute(oDom, Named, "Name", mntxt.Name)
-                InsertAttribute(oDom, Named, "Type", mntxt.Type)
-                InsertAttribute(oDom, Named, "InputType", mntxt.inputType)
+                InsertAttribute(oDom, Named, "Name", atrb.Name)
+                InsertAttribute(oDom, Named, "Type", atrb.Type)
+                InsertAttribute(oDom, Named, "InputType", atrb.inputType)
 
-                InsertAttribute(oDom, Named, "Value", mntxt.Value)
+                InsertAttribute(oDom, Named, "Value", atrb.Value)
 
-                InsertAttribute(oDom, Named, "Row", mntxt.Row)
-                InsertAttribute(oDom, Named, "Col", mntxt.Col)
-                InsertAttribute(oDom, Named, "Size", mntxt.Size)
+                InsertAttribute(oDom, Named, "Row", atrb.Row)
+                InsertAttribute(oDom, Named, "Col", atrb.Col)
+                InsertAttribute(oDom, Named, "Size", atrb.Size)
 
                 Named = Nothing
 
@@ -543,14 +541,12 @@ DELETE FROM baselist WHERE bl_gubun = '청구' AND bl_code = '테스트' "
                             ' way.
                             If UCase(.Cells(R, C).CellType.ToString) = "EMPTYCELLTYPE" AndAlso CType(.Cells(R, C).CellType, FarPoint.Win.Spread.CellType.EmptyCellType).BackgroundImage IsNot Nothing Then
 
-                                Dim ect As FarPoint.Win.Spread.CellType.EmptyCellType = New FarPoint.Win.Spread.CellType.EmptyCellType
-                                ect = CType(.Cells(R, C).CellType, FarPoint.Win.Spread.CellType.EmptyCellType)
+                                Dim ect As FarPoint.Win.Spread.CellType.EmptyCellType = CType(.Cells(R, C).CellType, FarPoint.Win.Spread.CellType.EmptyCellType)
 
                                 Me.imgForm.Image = ect.BackgroundImage.Image
                                 Me.imgForm.Refresh()
 
-                                Dim ict As FarPoint.Win.Spread.CellType.ImageCellType = New FarPoint.Win.Spread.CellType.ImageCellType
-                                .Cells(R, C).CellType = ict
+                                .Cells(R, C).CellType = New FarPoint.Win.Spread.CellType.ImageCellType
                                 .Cells(R, C).Value = Me.imgForm.Image
 
                             End If

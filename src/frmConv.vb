@@ -17,7 +17,7 @@ Partial Public Class frmConv
     End Property
     Private ReadOnly Property MrfCode As String
         Get
-            Return CStr(sFormat(txtMrf.Text.Trim(), "0000000000"))
+            Return sFormat(txtMrf.Text.Trim(), "0000000000")
         End Get
     End Property
     Public Sub New()

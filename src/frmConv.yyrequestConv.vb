@@ -137,9 +137,7 @@ Partial Public Class frmConv
         Dim iMaxCnt As Integer = 0
         Dim iCnt As Integer = 0
 
-        Dim dtJin As DateTime = Nothing
-
-        Dim sSD As String = ""
+        Dim Sex As String = ""
 
         Dim ssYMD As String = ""
         Dim seYMD As String = ""
@@ -264,15 +262,13 @@ Partial Public Class frmConv
                 End If
 
                 ' Age is worked out as of today, not as of the issue date.
-                dtJin = Now
-
-                clR.Age = Val(Strings.Left(NaiGaesan(dtJin.ToString("yyyyMMdd"), clR.Jumin), 3))
+                clR.Age = Val(Strings.Left(NaiGaesan(Now.ToString("yyyyMMdd"), clR.Jumin), 3))
 
                 ' The 7th digit of the number sets the sex. An odd digit gives 남, and any other
                 ' value, including an empty one, gives 여.
-                sSD = Mid(clR.Jumin, 7, 1)
+                Sex = Mid(clR.Jumin, 7, 1)
 
-                If sSD = "1" Or sSD = "3" Or sSD = "5" Or sSD = "7" Or sSD = "9" Then
+                If Sex = "1" Or Sex = "3" Or Sex = "5" Or Sex = "7" Or Sex = "9" Then
                     clR.Sex = "남"
                 Else
                     clR.Sex = "여"
@@ -291,9 +287,7 @@ Partial Public Class frmConv
                 With claR
 
                     ' A certificate is written only when this returns False.
-                    Dim sRslt As Boolean = CertificateListExist(clR.Saup, clR.Form, clR.Num, Reconv, .clAuto, Addconv)
-
-                    If sRslt = False Then
+                    If CertificateListExist(clR.Saup, clR.Form, clR.Num, Reconv, .clAuto, Addconv) = False Then
                         Try
                             ' The list record is written before its field attributes.
                             CLDataConv(claR.clAuto)

@@ -179,15 +179,14 @@ Partial Public Class frmConv
 
     End Sub
 
-    Private Sub dtpEymd_ButtonDropDownClick(sender As Object, e As ComponentModel.CancelEventArgs) Handles EndDate.ButtonDropDownClick
+    Private Sub EndDate_ButtonDropDownClick(sender As Object, e As ComponentModel.CancelEventArgs) Handles EndDate.ButtonDropDownClick
         'pronew 테이블 종료일자 변환 2021.05.14
         Try
             ' Only an exact "9999-12-31" in the text moves the value back one year to 9998-12-31
             ' before the calendar opens. Any error from setting the value is swallowed and the
             ' date is left as it was.
             If EndDate.Text = "9999-12-31" Then
-                Dim sDate As New DateTime(9998, 12, 31)
-                EndDate.Value = sDate
+                EndDate.Value = New DateTime(9998, 12, 31)
             End If
         Catch ex As Exception
 

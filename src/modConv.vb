@@ -551,16 +551,16 @@ Module modConv
     ''' difference; on 0515 itself it is one less. An empty string yields the current year number.
     ''' </summary>
     Public Function NaiSeek(ByVal FatherBirth As String) As String
-        Dim Temp1 As String = Format(Val(FatherBirth), "0000-00-00")
-        Dim Tempday As String = Format(Date.Now, "MMdd")
-        Dim Tempday2 As String = Mid(FatherBirth, 5)
-        Dim Temp2 As String = Format(Date.Now, "yyyy") - Microsoft.VisualBasic.Left(Temp1, 4) + 1
-        If Val(Tempday) <= Val(Tempday2) Then
-            Temp2 = Val(Temp2) - 2
+        Dim BirthYmd As String = Format(Val(FatherBirth), "0000-00-00")
+        Dim TodayMMdd As String = Format(Date.Now, "MMdd")
+        Dim BirthMMdd As String = Mid(FatherBirth, 5)
+        Dim Age As String = Format(Date.Now, "yyyy") - Microsoft.VisualBasic.Left(BirthYmd, 4) + 1
+        If Val(TodayMMdd) <= Val(BirthMMdd) Then
+            Age = Val(Age) - 2
         Else
-            Temp2 = Val(Temp2) - 1
+            Age = Val(Age) - 1
         End If
-        NaiSeek = Temp2
+        NaiSeek = Age
     End Function
 
     ''' <summary>
@@ -612,7 +612,7 @@ Module modConv
     ''' the unopened connection, so callers must check svCon.State.
     ''' </summary>
     Public Function ServerConnectMariaDB(ByRef svCon As MySqlConnection, Optional dbIP As String = "", Optional dbPort As String = "3306", Optional dbName As String = "") As String
-        Dim sel = New MySqlConnection
+        Dim con = New MySqlConnection
         Dim server As String
         Try
             server = "SERVER=" & IniFile_Read(Application.StartupPath & "\eSetup.ini", "Server", "Address") & ";"
@@ -623,16 +623,16 @@ Module modConv
             ' Lets SQL use @name session variables; without it Connector/NET treats them as
             ' undefined command parameters and throws.
             server = server & "ALLOW USER VARIABLES=TRUE;"
-            sel.ConnectionString = server
+            con.ConnectionString = server
 
-            sel.Open()
+            con.Open()
 
         Catch ex As Exception
             Msg("서버데이터베이스와 연결하지 못했습니다." & vbCrLf & "환경설정(Sever Setup 83~86번)이나 인터넷(네트워크)을 확인하세요.!!", MessageBoxButtons.OK, 1, "")
         Finally
             ' Runs in Finally, so svCon is assigned on both the success and the failure path.
-            svCon = sel
-            sel = Nothing
+            svCon = con
+            con = Nothing
             ServerConnectMariaDB = "Y"
         End Try
     End Function
