@@ -128,8 +128,7 @@ Namespace FarPoint.Win.Spread
 
         ' Replaces all sheets with the one at sheetIndex in a file written by Save.
         Public Sub OpenSpreadFile(fileName As String, sheetIndex As Integer)
-            Dim sheets = SpreadFile.Read(fileName)
-            Me.Sheets.Replace({sheets(sheetIndex)})
+            Sheets.Replace({SpreadFile.Read(fileName)(sheetIndex)})
             ResetScroll()
         End Sub
 

@@ -5,7 +5,6 @@ Imports System.Threading
 ' answers each message box the program shows, as a user would.
 Public Module Ui
     Private host As Control
-    Private lastBoxes As New List(Of String)
 
     Private Sub EnsureThread()
         If host IsNot Nothing Then Return
