@@ -402,24 +402,24 @@ Partial Public Class frmConv
         Next
         Bar.Value = 0
         Bar.Text = "지원실 변환 준비중..."
-        Dim Query, RealNum As String
+        Dim Query, ChTable As String
         Dim ChoRec As DataTable
-        RealNum = ""
+        ChTable = ""
         Query = " SHOW TABLES LIKE 'ch%'"
         ChoRec = modCommon.My_SELECT(modCommon.myCon, Query, modCommon.WSREC.DBDir)
         If ChoRec.Rows.Count > 0 Then
 
             For i As Integer = 0 To ChoRec.Rows.Count - 1
-                RealNum = Trim(ChoRec.Rows(i).Item(0) & "")
+                ChTable = Trim(ChoRec.Rows(i).Item(0) & "")
 
                 Try
                     Dim Ch_ymd As String
-                    Ch_ymd = Mid(RealNum, 3)
+                    Ch_ymd = Mid(ChTable, 3)
                     Bar.Value = Int((i + 1) / ChoRec.Rows.Count * 100)
                     ' Only names made of "ch" plus six digits, e.g. ch202103, are treated as
                     ' support tables; other ch-prefixed tables are skipped.
                     If IsNumeric(Ch_ymd) AndAlso Ch_ymd.Length = 6 Then
-                        TableCreate(modCommon.myCon, "support", modCommon.WSREC.DBDir, RealNum)
+                        TableCreate(modCommon.myCon, "support", modCommon.WSREC.DBDir, ChTable)
                         ' Both updates are sent in one execution against the same table name.
                         Query = String.Format("
 UPDATE {0} SET ch_joje = 1 
@@ -432,10 +432,10 @@ WHERE ch_gubun = '01'
 AND ch_dc = '1' 
 AND ch_chk = '1'
 AND ch_joje = '1'
-AND ch_outage = 0 ;", RealNum, RealNum)
+AND ch_outage = 0 ;", ChTable, ChTable)
 
                         My_EXECUTE(modCommon.myCon, Query, modCommon.WSREC.DBDir)
-                        Bar.Text = RealNum & " 테이블 변환 완료 (" & Bar.Value & "%)"
+                        Bar.Text = ChTable & " 테이블 변환 완료 (" & Bar.Value & "%)"
                     End If
                 Catch ex As Exception
                     modCommon.ErrLog2(Query + vbCrLf + ex.Message, True)
